@@ -1,0 +1,61 @@
+Partial Class MivolorViewer
+    Inherits System.Windows.Forms.UserControl
+
+    Friend WithEvents SplitContainer4 As System.Windows.Forms.SplitContainer
+    Friend WithEvents ViewFrame4 As Mivolor20.ViewFrame
+    Friend WithEvents ViewFrame5 As Mivolor20.ViewFrame
+    Friend WithEvents ViewFrame3 As Mivolor20.ViewFrame
+    Friend WithEvents SplitContainer2 As System.Windows.Forms.SplitContainer
+    Friend WithEvents TopToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents ViewFrame1 As Mivolor20.ViewFrame
+    Friend WithEvents ViewFrame2 As Mivolor20.ViewFrame
+    Friend WithEvents BottomToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents ZoomOutStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents RightToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents ZoomInStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents LocationStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents DistanceStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents BearingStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents AreaStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents HeightStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ElevationStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents LeftToolStripPanel As System.Windows.Forms.ToolStripPanel
+    Friend WithEvents toolStripContainer2 As System.Windows.Forms.ToolStripContainer
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents SplitContainer3 As System.Windows.Forms.SplitContainer
+    Friend WithEvents XYStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MivolorPrintDocument1 As Mivolor20.MivolorPrintDocument
+    Friend WithEvents SettingsMenu As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents FileMenu As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents StartSavingMeasurementsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents PrintToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintPreviewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintSetupToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SettingsStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LanguageToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EnglishToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EspañolToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeutschToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FrançaisToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ItalianoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NederlandsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PortuguésToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DanskToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NorskToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SuomiToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RomânaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LayoutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SingleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DualToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ThreeViewsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FourViewsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PentaViewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents FentafenWebsiteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SendFeedbackToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+
+End Class

@@ -720,7 +720,7 @@ namespace AlvaVo
         }
 
         /// <summary>
-        /// Returns "ORTHO" when unavailable.
+        /// Returns the ortho view type, ViewTypeOrtho ("MOSAIC"), when unavailable.
         /// </summary>
         public static string GetViewType(int viewIndex)
         {
@@ -728,14 +728,14 @@ namespace AlvaVo
             {
                 if (_viewerForm == null)
                 {
-                    return "ORTHO";
+                    return ViewTypeOrtho;
                 }
 
                 return _viewerForm.GetViewType(viewIndex);
             }
             catch
             {
-                return "ORTHO";
+                return ViewTypeOrtho;
             }
         }
 

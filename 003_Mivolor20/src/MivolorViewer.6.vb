@@ -58,7 +58,7 @@ Partial Public Class MivolorViewer
                 ' gives a distance of 400. The Double result is converted to Integer by rounding.
                 ' Each split must use the same dimension that SplitContainer_SplitterMoved uses
                 ' when reading it back, or the value drifts on each round trip.
-                SplitContainer1.SplitterDistance = Me.UserSettings.Settings.DualSplitContainer1 * Width / 100
+                SplitContainer1.SplitterDistance = UserSettings.Settings.DualSplitContainer1 * Width / 100
 
                 UserSettings.ModeToViewAndOrientation(UserSettings.Settings.DualViewFrame1Mode, myViewIndexType, myViewIndexOrientation)
                 ViewFrame1.MapMain.ConfigureMap(myViewIndexType, myViewIndexOrientation, UserSettings.Settings.DualViewFrame1Zoom, ViewFrame1.MapMain.WorldPoint, False)
@@ -79,8 +79,8 @@ Partial Public Class MivolorViewer
 
                 ' Tri stores SplitContainer2 against Width and SplitContainer4 against Height.
                 ' SplitContainer_SplitterMoved pairs them the same way.
-                SplitContainer2.SplitterDistance = Me.UserSettings.Settings.TriSplitContainer2 * Width / 100
-                SplitContainer4.SplitterDistance = Me.UserSettings.Settings.TriSplitContainer4 * Height / 100
+                SplitContainer2.SplitterDistance = UserSettings.Settings.TriSplitContainer2 * Width / 100
+                SplitContainer4.SplitterDistance = UserSettings.Settings.TriSplitContainer4 * Height / 100
 
                 UserSettings.ModeToViewAndOrientation(UserSettings.Settings.TriViewFrame3Mode, myViewIndexType, myViewIndexOrientation)
                 ViewFrame3.MapMain.ConfigureMap(myViewIndexType, myViewIndexOrientation, UserSettings.Settings.TriViewFrame3Zoom, ViewFrame3.MapMain.WorldPoint, False)
@@ -103,9 +103,9 @@ Partial Public Class MivolorViewer
                 SplitContainer4.Panel1Collapsed = False
                 SplitContainer4.Panel2Collapsed = False
 
-                SplitContainer1.SplitterDistance = Me.UserSettings.Settings.TetraSplitContainer1 * Width / 100
-                SplitContainer3.SplitterDistance = Me.UserSettings.Settings.TetraSplitContainer3 * Height / 100
-                SplitContainer4.SplitterDistance = Me.UserSettings.Settings.TetraSplitContainer4 * Height / 100
+                SplitContainer1.SplitterDistance = UserSettings.Settings.TetraSplitContainer1 * Width / 100
+                SplitContainer3.SplitterDistance = UserSettings.Settings.TetraSplitContainer3 * Height / 100
+                SplitContainer4.SplitterDistance = UserSettings.Settings.TetraSplitContainer4 * Height / 100
 
                 UserSettings.ModeToViewAndOrientation(UserSettings.Settings.TetraViewFrame1Mode, myViewIndexType, myViewIndexOrientation)
                 ViewFrame1.MapMain.ConfigureMap(myViewIndexType, myViewIndexOrientation, UserSettings.Settings.TetraViewFrame1Zoom, ViewFrame1.MapMain.WorldPoint, False)
@@ -135,10 +135,10 @@ Partial Public Class MivolorViewer
                 SplitContainer4.Panel1Collapsed = False
                 SplitContainer4.Panel2Collapsed = False
 
-                SplitContainer1.SplitterDistance = Me.UserSettings.Settings.PentaSplitContainer1 * Width / 100
-                SplitContainer2.SplitterDistance = Me.UserSettings.Settings.PentaSplitContainer2 * Width / 100
-                SplitContainer3.SplitterDistance = Me.UserSettings.Settings.PentaSplitContainer3 * Height / 100
-                SplitContainer4.SplitterDistance = Me.UserSettings.Settings.PentaSplitContainer4 * Height / 100
+                SplitContainer1.SplitterDistance = UserSettings.Settings.PentaSplitContainer1 * Width / 100
+                SplitContainer2.SplitterDistance = UserSettings.Settings.PentaSplitContainer2 * Width / 100
+                SplitContainer3.SplitterDistance = UserSettings.Settings.PentaSplitContainer3 * Height / 100
+                SplitContainer4.SplitterDistance = UserSettings.Settings.PentaSplitContainer4 * Height / 100
 
                 UserSettings.ModeToViewAndOrientation(UserSettings.Settings.PentaViewFrame3Mode, myViewIndexType, myViewIndexOrientation)
                 ViewFrame3.MapMain.ConfigureMap(myViewIndexType, myViewIndexOrientation, UserSettings.Settings.PentaViewFrame3Zoom, ViewFrame3.MapMain.WorldPoint, False)
@@ -190,6 +190,18 @@ Partial Public Class MivolorViewer
             MessageBox.Show(msg, Translator.LibraryNotLoadedTitle)
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' A view opens on the last coordinate gone to (stored in EPSG:3785); before the first, on the
+    ''' data loader's default position.
+    ''' </summary>
+    Private Sub InitializeViewFrame(ByVal frame As ViewFrame)
+        If UserSettings.Settings.LastX = 0 AndAlso UserSettings.Settings.LastY = 0 Then
+            frame.GotoDefaultLatLon()
+        Else
+            frame.MapMain.PanTo(UserSettings.Settings.LastX, UserSettings.Settings.LastY)
+        End If
     End Sub
     ''' <summary>
     ''' x and y arrive in the given EPSG code with its proj parameters. They are reprojected in
@@ -406,7 +418,7 @@ Partial Public Class MivolorViewer
 
         ' viewindex is taken as 1-based here, so a value of 0 would index out of range. The mode
         ' combines the new view with the frame's current orientation.
-        Dim mystr As String = Mivolor.Utils.UserSettings.ViewAndOrientationToMode(e.View, _viewframes(viewindex - 1).MapMain.Orientation)
+        Dim mystr As String = UserSettings.ViewAndOrientationToMode(e.View, _viewframes(viewindex - 1).MapMain.Orientation)
 
         RaiseEvent ModeChanged(mystr, viewindex)
 
@@ -420,7 +432,7 @@ Partial Public Class MivolorViewer
         RaiseEvent OrientationChanged(e.Orientation.ToString, viewindex)
 
         ' Combines the frame's current view with the new orientation.
-        Dim mystr As String = Mivolor.Utils.UserSettings.ViewAndOrientationToMode(_viewframes(viewindex - 1).MapMain.View, e.Orientation)
+        Dim mystr As String = UserSettings.ViewAndOrientationToMode(_viewframes(viewindex - 1).MapMain.View, e.Orientation)
 
         RaiseEvent ModeChanged(mystr, viewindex)
 

@@ -132,9 +132,7 @@ Partial Public Class MivolorViewer
 
 #Region "measure"
 
-    Private Sub OnLocationMeasured(ByVal sender As Object, ByVal e As PointMeasuredEventArgs) _
-        Handles ViewFrame1.LocationMeasured, ViewFrame2.LocationMeasured, _
-                    ViewFrame3.LocationMeasured, ViewFrame4.LocationMeasured, ViewFrame5.LocationMeasured
+    Private Sub OnLocationMeasured(ByVal sender As Object, ByVal e As PointMeasuredEventArgs)
         RaiseEvent LocationMeasured(e.X, e.Y, UserSettings.Settings.Table, UserSettings.Settings.ColumnArea)
     End Sub
 
@@ -167,7 +165,9 @@ Partial Public Class MivolorViewer
     ''' X is raised before Y, each with its own column, so a subscriber writing both fields sees
     ''' them in that order.
     ''' </summary>
-    Private Sub OnLocationMeasured(ByVal x As Double, ByVal y As Double)
+    Private Sub OnLocationMeasured(ByVal x As Double, ByVal y As Double) _
+        Handles ViewFrame1.LocationMeasured, ViewFrame2.LocationMeasured, _
+                    ViewFrame3.LocationMeasured, ViewFrame4.LocationMeasured, ViewFrame5.LocationMeasured
         RaiseEvent LocationXMeasured(x, UserSettings.Settings.Table, UserSettings.Settings.ColumnX)
         RaiseEvent LocationYMeasured(y, UserSettings.Settings.Table, UserSettings.Settings.ColumnY)
     End Sub
@@ -446,7 +446,7 @@ Partial Public Class MivolorViewer
                         result = False
                     End If
                 Next
-            ElseIf options.MapDataMode = DataMode.Internet Then
+            ElseIf options.MapDataMode = DataMode.FentafenMivolor Then
                 result = True ' no check of license for licensed data over internet needed
             End If
         Catch ex As Exception

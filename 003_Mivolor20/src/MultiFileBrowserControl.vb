@@ -44,7 +44,7 @@ Public Class MultiFileBrowserControl
 #End Region
 
     Public Sub ChangeLanguage()
-        Me.btnAddNew.Image = My.Resources.AddIcon
+        Me.btnAddNew.Image = My.Resources.Resources.AddIcon
         Me.btnAddNew.Text = Translator.OptionFormAddNew
     End Sub
 

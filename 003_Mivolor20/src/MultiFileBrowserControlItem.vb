@@ -29,7 +29,7 @@ Public Class MultiFileBrowserControlItem
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        Me.btnDelete.Image = My.Resources.DeleteIcon
+        Me.btnDelete.Image = My.Resources.Resources.DeleteIcon
     End Sub
 #End Region
 

@@ -661,7 +661,7 @@ Friend Class OptionsForm
         ' The index sets how many year boxes are shown: 1, 2, 3, 4 or 5 for mono through penta.
         ' txtYear3 is moved to fit each picture.
         If cmbLayout.SelectedIndex = 0 Then
-            layoutPicture.BackgroundImage = My.Resources.mono
+            layoutPicture.BackgroundImage = My.Resources.Resources.mono
             txtYear1.Visible = False
             txtYear2.Visible = False
             txtYear3.Visible = True
@@ -669,7 +669,7 @@ Friend Class OptionsForm
             txtYear5.Visible = False
             txtYear3.Location = New Point(157, 150)
         ElseIf cmbLayout.SelectedIndex = 1 Then
-            layoutPicture.BackgroundImage = My.Resources.dual
+            layoutPicture.BackgroundImage = My.Resources.Resources.dual
             txtYear1.Visible = True
             txtYear2.Visible = False
             txtYear3.Visible = True
@@ -677,7 +677,7 @@ Friend Class OptionsForm
             txtYear5.Visible = False
             txtYear3.Location = New Point(230, 150)
         ElseIf cmbLayout.SelectedIndex = 2 Then
-            layoutPicture.BackgroundImage = My.Resources.tri
+            layoutPicture.BackgroundImage = My.Resources.Resources.tri
             txtYear1.Visible = False
             txtYear2.Visible = False
             txtYear3.Visible = True
@@ -685,7 +685,7 @@ Friend Class OptionsForm
             txtYear5.Visible = True
             txtYear3.Location = New Point(50, 150)
         ElseIf cmbLayout.SelectedIndex = 3 Then
-            layoutPicture.BackgroundImage = My.Resources.tetra
+            layoutPicture.BackgroundImage = My.Resources.Resources.tetra
             txtYear1.Visible = True
             txtYear2.Visible = True
             txtYear3.Visible = False
@@ -693,7 +693,7 @@ Friend Class OptionsForm
             txtYear5.Visible = True
             txtYear3.Location = New Point(157, 150)
         ElseIf cmbLayout.SelectedIndex = 4 Then
-            layoutPicture.BackgroundImage = My.Resources.penta
+            layoutPicture.BackgroundImage = My.Resources.Resources.penta
             txtYear1.Visible = True
             txtYear2.Visible = True
             txtYear3.Visible = True
@@ -859,7 +859,7 @@ Friend Class OptionsForm
                     ' Row index in fentafenLibsControls is assumed to match the position in
                     ' FentafenLocalLibPaths.
                     For index = 0 To _opt.FentafenLocalLibPaths.Count - 1
-                        licenseres = Mivolor.Controls.LicenseUtilities.VerifyLicense(_opt.FentafenLocalLibPaths(index), _opt.FentafenLicenseFilePaths)
+                        licenseres = LicenseUtilities.VerifyLicense(_opt.FentafenLocalLibPaths(index), _opt.FentafenLicenseFilePaths)
                         If licenseres = VerifyLicenseResult.Success Then
                             ' Passing Nothing clears any error left on this row by an earlier OK
                             ' press.

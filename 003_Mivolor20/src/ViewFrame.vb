@@ -308,7 +308,7 @@ Public Class ViewFrame
     Private Sub OnAreaMeasured(ByVal sender As Object, ByVal e As SingleValueMeasuredEventArgs) Handles AreaControl.OnAreaMeasured
         toolStripStatusMeasure.Text = String.Format(Translator.MainFormString7, ConvertArea(e.Measure).ToString("0.000", _numberFormat_EnUS), AreaUnits)
     End Sub
-    Private Sub OnBearingMeasured(ByVal sender As Object, ByVal e As SingleValueMeasuredEventArgs) Handles AreaControl.OnAreaMeasured
+    Private Sub OnBearingMeasured(ByVal sender As Object, ByVal e As SingleValueMeasuredEventArgs) Handles BearingControl.OnBearingMeasured
         toolStripStatusMeasure.Text = String.Format(Translator.MainFormString8, e.Measure.ToString("0.0", _numberFormat_EnUS))
     End Sub
     Private Sub OnDistanceMeasured(ByVal sender As Object, ByVal e As SingleValueMeasuredEventArgs) Handles LengthControl.OnLengthMeasured

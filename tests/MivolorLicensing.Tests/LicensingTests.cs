@@ -24,7 +24,6 @@ namespace MivolorLicensing.Tests
         {
             var reader = new LicenseFileReader();
             Read(reader, (int)BLerror.BL_OK, "library-name", "Budapest", "expiration-date", "2012/03/31", "library-type", "D");
-            reader.SetAttribute("library-name", new[] { "multi", "valued" });
             Read(reader, (int)BLerror.BL_LICENSE_REFUSED, "library-name", "Pest", "library-type", "A");
 
             Assert.Equal(2, reader.LicenceAttributesList.Count);

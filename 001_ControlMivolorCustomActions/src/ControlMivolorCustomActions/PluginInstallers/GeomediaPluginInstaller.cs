@@ -177,6 +177,7 @@ namespace ControlMivolorCustomActions.PluginInstallers
                 {
                     // Every subkey is checked, so all entries with this Description are removed,
                     // including those from repeated installs.
+                    int removed = 0;
                     foreach (string name in userCommandsKey.GetSubKeyNames())
                     {
                         RegistryKey indexKey = userCommandsKey.OpenSubKey(name, true);
@@ -192,6 +193,7 @@ namespace ControlMivolorCustomActions.PluginInstallers
                                 if (desc == "FentafenMIVOLOR Viewer")
                                 {
                                     userCommandsKey.DeleteSubKeyTree(name);
+                                    removed++;
                                 }
 
                             }
@@ -201,10 +203,10 @@ namespace ControlMivolorCustomActions.PluginInstallers
                     if (numValue != null)
                     {
                         int num = Convert.ToInt32(numValue);
-                        // The counter is never taken below zero.
-                        if (num > 0)
+                        // The counter goes down by the entries removed, never below zero.
+                        if (num > 0 && removed > 0)
                         {
-                            num--;
+                            num = Math.Max(0, num - removed);
                             userCommandsKey.SetValue("NumUserCommands", num);
                         }
                     }

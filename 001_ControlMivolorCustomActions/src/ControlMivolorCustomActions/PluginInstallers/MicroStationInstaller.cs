@@ -110,7 +110,7 @@ namespace ControlMivolorCustomActions.PluginInstallers
                         }
                         else
                         {
-                            if (subKey.GetValue("DisplayVersion") != null && subKey.GetValue("DisplayVersion").ToString().StartsWith("08.09") && subKey.GetValue("WorkspacePath") != null)
+                            if (subKey.GetValue("DisplayVersion") != null && subKey.GetValue("DisplayVersion").ToString().StartsWith("08.09") && subKey.GetValue("WorkspacePathPrefix") != null)
                             {
                                 string path = subKey.GetValue("WorkspacePathPrefix").ToString();
                                 if (Directory.Exists(path) && !installDirs.Contains(path))

@@ -56,15 +56,13 @@ namespace Mivolor.Controls
     public class MossaicImageryLayer : Layer
     {
         private const double WorldHalf = 20037508.342789244;
-        private readonly BDataLoader _dataLoader;
 
         public MossaicImageryLayer(Map map, bool isBaseLayer) : this(map, isBaseLayer, OrientationType.Normal, null, "", "EPSG:3785") { }
 
-        /// <summary>dataLoader Nothing means the map's loader. The stand-in's mosaic is always EPSG:3785, north up.</summary>
+        /// <summary>The stand-in's mosaic is always the map's imagery in EPSG:3785, north up, so orientation, dataLoader and projection change nothing.</summary>
         public MossaicImageryLayer(Map map, bool isBaseLayer, OrientationType orientation, BDataLoader dataLoader, string layerName, string projection) : base(map)
         {
             IsBaselayer = isBaseLayer;
-            _dataLoader = dataLoader;
             LayerName = layerName;
         }
 
@@ -74,13 +72,11 @@ namespace Mivolor.Controls
         public string DateFilter { get; set; }
 
         /// <summary>
-        /// With a data source in the loader: a flat fill (opaque for the base layer, see-through for
-        /// an overlay; in oblique view only over the loaded image's footprint) and the 256-pixel tile
-        /// grid. Without a data source there is no imagery and only the grid is drawn.
+        /// A flat fill (opaque for the base layer, see-through for an overlay; in oblique view only
+        /// over the loaded image's footprint), the 256-pixel tile grid and a label.
         /// </summary>
         internal override void Render(Graphics g)
         {
-            BDataLoader loader = _dataLoader ?? Map.DataLoader;
             RectangleF area = new RectangleF(0, 0, Map.Width, Map.Height);
             if (Map.View == ViewType.Oblique)
             {
@@ -88,12 +84,9 @@ namespace Mivolor.Controls
                 PointF ul = Map.ToScreen(fp.Left, fp.Top), lr = Map.ToScreen(fp.Right, fp.Bottom);
                 area = RectangleF.FromLTRB(ul.X, ul.Y, lr.X, lr.Y);
             }
-            if (loader != null && loader.DataSources.Count > 0)
-            {
-                Color fill = IsBaselayer ? (Map.View == ViewType.Oblique ? Color.SaddleBrown : Color.DarkOliveGreen)
-                                         : Color.FromArgb(60, Color.FromArgb(LayerName.GetHashCode() | unchecked((int)0xFF000000)));
-                using (var brush = new SolidBrush(fill)) g.FillRectangle(brush, area);
-            }
+            Color fill = IsBaselayer ? (Map.View == ViewType.Oblique ? Color.SaddleBrown : Color.DarkOliveGreen)
+                                     : Color.FromArgb(60, Color.FromArgb(LayerName.GetHashCode() | unchecked((int)0xFF000000)));
+            using (var brush = new SolidBrush(fill)) g.FillRectangle(brush, area);
             double tile = 256 * Map.Resolution;
             Bounds ext = Map.Extent;
             using (var pen = new Pen(Color.FromArgb(90, Color.White)))

@@ -25,7 +25,6 @@ namespace AlvaVo
         {
             Text = "Mivolor 2.0";
             Size = new System.Drawing.Size(1024, 768);
-            Controls.Add(_viewer);
             _viewer.SelectedPointChanged += (x, y) => { _lastSelectedX = x; _lastSelectedY = y; };
             _viewer.ObliqueLoaded += (id, w, h, ulx, uly, urx, ury, llx, lly, lrx, lry, view) => _obliqueNames[view] = id;
             _viewer.ExtentChanged += (ulx, uly, urx, ury, lrx, lry, llx, lly, x, y, view) =>
@@ -40,6 +39,8 @@ namespace AlvaVo
             _viewer.DistanceMeasured += Measured;
             _viewer.ElevationMeasured += Measured;
             _viewer.HeightMeasured += Measured;
+            // Added after subscribing, so the extents the views report on taking the window's size are kept.
+            Controls.Add(_viewer);
         }
 
         private void Measured(double measure, string table, string field)

@@ -1,5 +1,4 @@
 Imports Mivolor.Controls
-Imports Mivolor.Utils
 
 Partial Public Class MivolorViewer
     Inherits System.Windows.Forms.UserControl

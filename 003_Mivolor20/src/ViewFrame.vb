@@ -365,6 +365,12 @@ Public Class ViewFrame
 #End Region
 
 #Region "Image Screenshot Management Members"
+    ''' <summary>
+    ''' The view's picture for printing, without cross-hair, north arrow or half-built measurements.
+    ''' </summary>
+    Public Function GetImage() As Image
+        Return Me.MapMain.ExportMapToBitmap(False)
+    End Function
     Public Function GetImageProperties() As String
         Dim props As String
         Try
@@ -682,6 +688,44 @@ Public Class ViewFrame
         DisableAllControls()
         Me.EraseControl.Pressed = True
     End Sub
+    ''' <summary>
+    ''' Leaving edit mode clears the map: every tool is released and the eraser deletes the
+    ''' measurements.
+    ''' </summary>
+    Friend Sub ExitEdit()
+        EraseAllControls()
+    End Sub
+
+    ''' <summary>
+    ''' The toolbar button name presses the matching measuring tool, or releases it when it is
+    ''' already pressed. Every other tool, the eraser too, is released.
+    ''' </summary>
+    Friend WriteOnly Property ActiveButton() As String
+        Set(ByVal value As String)
+            Dim tool As MapButton = Nothing
+            Select Case value
+                Case "LocationStripButton"
+                    tool = LocationControl
+                Case "DistanceStripButton"
+                    tool = LengthControl
+                Case "BearingStripButton"
+                    tool = BearingControl
+                Case "AreaStripButton"
+                    tool = AreaControl
+                Case "HeightStripButton"
+                    tool = HeightControl
+                Case "ElevationStripButton"
+                    tool = ElevationControl
+            End Select
+            Dim press As Boolean = tool IsNot Nothing AndAlso Not tool.Pressed
+            DisableAllControls()
+            Me.EraseControl.Pressed = False
+            If press Then tool.Pressed = True
+        End Set
+    End Property
+
+    Friend Property ActiveNode() As Integer
+
     ''' <summary>
     ''' The eraser's state is left unchanged here.
     ''' </summary>

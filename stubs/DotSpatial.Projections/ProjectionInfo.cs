@@ -9,6 +9,8 @@ using System.Linq;
 using ProjNet.CoordinateSystems;
 using ProjNet.CoordinateSystems.Transformations;
 
+[assembly: System.Runtime.CompilerServices.InternalsVisibleTo("Mivolor.Controls")]
+
 namespace DotSpatial.Projections
 {
     public class ProjectionInfo
@@ -99,6 +101,14 @@ namespace DotSpatial.Projections
                 Projected = factory.CreateProjectedCoordinateSystem("projected", Geographic, Projection(factory, proj, metres),
                     new LinearUnit(metres, unit, "", 0, "", "", ""), new AxisInfo("East", AxisOrientationEnum.East), new AxisInfo("North", AxisOrientationEnum.North));
             }
+        }
+
+        // A system ProjNET read from WKT (Mivolor.Controls' .prj files); ProjNET shifts its datum against any system that gives one.
+        internal ProjectionInfo(CoordinateSystem system)
+        {
+            Projected = system as ProjectedCoordinateSystem;
+            IsLatLon = Projected == null;
+            Geographic = DatumGeographic = Projected?.GeographicCoordinateSystem ?? (GeographicCoordinateSystem)system;
         }
 
         public bool IsLatLon { get; }

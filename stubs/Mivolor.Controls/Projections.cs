@@ -1,15 +1,15 @@
 // Stand-in for the imagery map engine Mivolor.Controls: projections. Coordinate systems come from
-// EPSG codes (a small built-in table of PROJ.4 definitions), PROJ.4 strings or WKT; the maths is
-// handed on to ProjNET.
+// EPSG codes (a small built-in table of PROJ.4 definitions), PROJ.4 strings or WKT (read by ProjNET);
+// PROJ.4 is read and points are reprojected by the DotSpatial.Projections stand-in.
 using System;
 using System.Collections.Generic;
 using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Xml.Linq;
+using DotSpatial.Projections;
 using Mivolor.Controls.Projections;
 using ProjNet.CoordinateSystems;
-using ProjNet.CoordinateSystems.Transformations;
 using ProjNet.IO.CoordinateSystems;
 
 namespace Mivolor.Controls
@@ -44,15 +44,16 @@ namespace Mivolor.Controls
                 case DefType.Epsg:
                     int code = int.Parse(definition.Trim().Replace("EPSG:", ""), CultureInfo.InvariantCulture);
                     Name = "EPSG:" + code;
-                    CoordinateSystem = Proj4.Parse(Name, EpsgDefinition(code));
+                    Info = new ProjectionInfo(EpsgDefinition(code));
                     break;
                 case DefType.Proj4:
                     Name = definition;
-                    CoordinateSystem = Proj4.Parse("PROJ.4", definition);
+                    Info = new ProjectionInfo(definition);
                     break;
                 default:
-                    CoordinateSystem = (CoordinateSystem)CoordinateSystemWktReader.Parse(definition);
-                    Name = CoordinateSystem.Name;
+                    var system = (CoordinateSystem)CoordinateSystemWktReader.Parse(definition);
+                    Name = system.Name;
+                    Info = new ProjectionInfo(system);
                     break;
             }
         }
@@ -61,7 +62,7 @@ namespace Mivolor.Controls
         internal static ProjectionOsr Wgs84 { get; } = new ProjectionOsr(DefType.Epsg, "4326");
 
         public string Name { get; }
-        internal CoordinateSystem CoordinateSystem { get; }
+        internal ProjectionInfo Info { get; }
 
         /// <summary>Longitude (X) and latitude (Y) in WGS84 degrees.</summary>
         public XY ToLatLon(XY xy) => new ProjectionConverter(this, Wgs84).Transform(xy.X, xy.Y);
@@ -73,101 +74,6 @@ namespace Mivolor.Controls
             if (code > 32700 && code <= 32760) return $"+proj=utm +zone={code - 32700} +south +ellps=WGS84 +datum=WGS84 +units=m +no_defs";
             if (code >= 25828 && code <= 25838) return $"+proj=utm +zone={code - 25800} +ellps=GRS80 +towgs84=0,0,0,0,0,0,0 +units=m +no_defs";
             throw new ArgumentException("EPSG:" + code + " is not known to the map engine stand-in.");
-        }
-    }
-
-    /// <summary>Turns the PROJ.4 parameters the viewer uses (longlat, merc, tmerc, utm) into a ProjNET coordinate system.</summary>
-    internal static class Proj4
-    {
-        private static readonly Dictionary<string, double[]> Ellipsoids = new Dictionary<string, double[]>
-        {
-            { "WGS84", new[] { 6378137, 298.257223563 } },
-            { "GRS80", new[] { 6378137, 298.257222101 } },
-            { "airy", new[] { 6377563.396, 299.3249646 } },
-            { "intl", new[] { 6378388, 297.0 } },
-            { "bessel", new[] { 6377397.155, 299.1528128 } },
-            { "krass", new[] { 6378245, 298.3 } },
-            { "clrk66", new[] { 6378206.4, 294.9786982 } },
-            { "clrk80", new[] { 6378249.145, 293.465 } },
-        };
-
-        // datum -> ellipsoid, towgs84
-        private static readonly Dictionary<string, string[]> Datums = new Dictionary<string, string[]>
-        {
-            { "WGS84", new[] { "WGS84", "0,0,0" } },
-            { "NAD83", new[] { "GRS80", "0,0,0" } },
-            { "OSGB36", new[] { "airy", "446.448,-125.157,542.06,0.15,0.247,0.842,-20.489" } },
-            { "potsdam", new[] { "bessel", "598.1,73.7,418.2,0.202,0.045,-2.455,6.7" } },
-        };
-
-        private const string Wgs84GeogCs = "GEOGCS[\"WGS 84\",DATUM[\"WGS_1984\",SPHEROID[\"WGS 84\",6378137,298.257223563],TOWGS84[0,0,0,0,0,0,0]],PRIMEM[\"Greenwich\",0],UNIT[\"degree\",0.0174532925199433]]";
-
-        internal static CoordinateSystem Parse(string name, string proj4)
-        {
-            var p = new Dictionary<string, string>();
-            foreach (string token in proj4.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries).Where(t => t.StartsWith("+")))
-            {
-                string[] kv = token.Substring(1).Split(new[] { '=' }, 2);
-                p[kv[0]] = kv.Length > 1 ? kv[1] : "";
-            }
-            string Get(string key, string otherwise) => p.TryGetValue(key, out string v) ? v : otherwise;
-            double Num(string key, double otherwise) => p.TryGetValue(key, out string v) ? double.Parse(v, CultureInfo.InvariantCulture) : otherwise;
-            string F(double v) => v.ToString("R", CultureInfo.InvariantCulture);
-
-            Datums.TryGetValue(Get("datum", ""), out string[] datum);
-            string ellps = Get("ellps", datum?[0] ?? "WGS84");
-            if (!Ellipsoids.TryGetValue(ellps, out double[] e)) throw new NotSupportedException("Ellipsoid " + ellps);
-            double a = Num("a", e[0]);
-            double rf = p.ContainsKey("b") ? (Num("b", a) == a ? 0 : a / (a - Num("b", a))) : Num("rf", e[1]);
-            string towgs84 = Get("towgs84", datum?[1] ?? (Get("nadgrids", "") == "@null" ? "0,0,0" : null));
-            string towgs = towgs84 == null ? "" : ",TOWGS84[" + string.Join(",", (towgs84 + ",0,0,0,0").Split(',').Take(7)) + "]";
-            string geogcs = $"GEOGCS[\"{name}\",DATUM[\"{Get("datum", ellps)}\",SPHEROID[\"{ellps}\",{F(a)},{F(rf)}]{towgs}],PRIMEM[\"Greenwich\",0],UNIT[\"degree\",0.0174532925199433]]";
-
-            string proj = Get("proj", "longlat");
-            string projection;
-            var pars = new List<string>();
-            switch (proj)
-            {
-                case "longlat":
-                case "latlong":
-                case "lonlat":
-                case "latlon":
-                    return (CoordinateSystem)CoordinateSystemWktReader.Parse(geogcs);
-                case "merc" when rf == 0:
-                    // Mercator on the sphere over WGS84 degrees (the web map's spherical Mercator).
-                    geogcs = Wgs84GeogCs;
-                    projection = "Popular Visualisation Pseudo-Mercator";
-                    pars.Add("latitude_of_origin,0");
-                    pars.Add("central_meridian," + F(Num("lon_0", 0)));
-                    break;
-                case "merc":
-                    projection = p.ContainsKey("lat_ts") ? "Mercator_2SP" : "Mercator_1SP";
-                    pars.Add("central_meridian," + F(Num("lon_0", 0)));
-                    pars.Add(p.ContainsKey("lat_ts") ? "standard_parallel_1," + F(Num("lat_ts", 0)) : "scale_factor," + F(Num("k", Num("k_0", 1))));
-                    break;
-                case "tmerc":
-                case "utm":
-                    projection = "Transverse_Mercator";
-                    bool utm = proj == "utm";
-                    pars.Add("latitude_of_origin," + F(utm ? 0 : Num("lat_0", 0)));
-                    pars.Add("central_meridian," + F(utm ? Num("zone", 0) * 6 - 183 : Num("lon_0", 0)));
-                    pars.Add("scale_factor," + F(utm ? 0.9996 : Num("k", Num("k_0", 1))));
-                    if (utm)
-                    {
-                        p["x_0"] = "500000";
-                        p["y_0"] = p.ContainsKey("south") ? "10000000" : "0";
-                    }
-                    break;
-                default:
-                    throw new NotSupportedException("PROJ.4 projection " + proj);
-            }
-            pars.Add("false_easting," + F(Num("x_0", 0)));
-            pars.Add("false_northing," + F(Num("y_0", 0)));
-            double toMeter = Num("to_meter", Get("units", "m") == "us-ft" ? 1200.0 / 3937 : Get("units", "m") == "ft" ? 0.3048 : 1);
-            string wkt = $"PROJCS[\"{name}\",{geogcs},PROJECTION[\"{projection}\"],"
-                + string.Concat(pars.Select(x => "PARAMETER[\"" + x.Replace(",", "\",") + "],"))
-                + $"UNIT[\"metre\",{F(toMeter)}]]";
-            return (CoordinateSystem)CoordinateSystemWktReader.Parse(wkt);
         }
     }
 
@@ -211,17 +117,19 @@ namespace Mivolor.Controls.Projections
 {
     public class ProjectionConverter
     {
-        private readonly MathTransform _transform;
+        private readonly ProjectionInfo _source, _target;
 
         public ProjectionConverter(ProjectionOsr source, ProjectionOsr target)
         {
-            _transform = new CoordinateTransformationFactory().CreateFromCoordinateSystems(source.CoordinateSystem, target.CoordinateSystem).MathTransform;
+            _source = source.Info;
+            _target = target.Info;
         }
 
         internal XY Transform(double x, double y)
         {
-            double[] r = _transform.Transform(new[] { x, y });
-            return new XY(r[0], r[1]);
+            double[] xy = { x, y };
+            Reproject.ReprojectPoints(xy, null, _source, _target, 0, 1);
+            return new XY(xy[0], xy[1]);
         }
     }
 }

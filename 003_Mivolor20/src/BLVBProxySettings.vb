@@ -74,16 +74,12 @@ Public Class BLVBProxySettings
     'basic   ‘base64_encoded(username:password)’
     Public Overrides Function GetProxyAuthorization(ByVal scheme As BSDKW.BProxySettings.BLAuthenticationScheme, ByVal realm As String) As String
         Try
-            ' This is read before the reset below. So the call that clears the saved credentials
-            ' still returns "user:password" built from the now empty values. The dialog first
-            ' appears on the call after that.
-            Dim autoLogin As Boolean = Not String.IsNullOrEmpty(UserSettings.Settings.ProxyUser)
-
             'in case of error in try we reset user and password to nothing to ask again for user/password
             If tryCounter > 0 Then
                 UserSettings.Settings.ProxyUser = String.Empty
                 UserSettings.Settings.ProxyPassword = String.Empty
             End If
+            Dim autoLogin As Boolean = Not String.IsNullOrEmpty(UserSettings.Settings.ProxyUser)
 
             'if user and password are set in user settings we use them ,
             'the the proxy settings form will not be shown until the next try whicht 2 or more. 

@@ -35,6 +35,7 @@ Public Class FentafenDataHelper
 
                 If Not osrProj Is Nothing Then
                     Dim tileImageLayer As New TiledRasterImageLayer(map, file.FullName, osrProj)
+                    map.AddOverlay(tileImageLayer)
 
                     newLayers.Add(tileImageLayer)
                 Else

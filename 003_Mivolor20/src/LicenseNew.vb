@@ -10,7 +10,7 @@ Public Class LicenseNew
 
   Private centuryBegin As DateTime
   Public Shared oldLicenseExpires As DateTime
-  Public Shared LICENSE_EXTENSION As String
+  Public Shared LICENSE_EXTENSION As String = ".bll"
   Public Const METADATA_RELATIVE_PATH As String = "\metadata\library_info.bdb"
 
   Private _LicenseHash As String

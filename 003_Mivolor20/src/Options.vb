@@ -133,9 +133,7 @@ Class Options
     Dim _lastX As Double = 0
     Dim _lastY As Double = 0
     ''' <summary>
-    ''' Overlays is not in the ReadUserSettings list and no Save method writes it. Within this class
-    ''' it changes only through its property, CopyValues, or an "Overlays=" line given to
-    ''' OpenFilename or OpenString.
+    ''' Overlays is saved with the general settings and by the layer-manager button.
     ''' </summary>
     Dim _overlays As Boolean = False
     Dim _cacheFolder As String = String.Empty
@@ -1537,7 +1535,7 @@ Class Options
                                  "Year1", "Year2", "Year3", "Year4", "Year5",
                                  "ProxyNone", "ProxyAddress", "ProxyUser", "ProxyPassword",
                                  "FastObliqueOverlay", "FastObliqueOverlayNumPoints", "BaseLayerPriority",
-                                 "TileOverlays"}
+                                 "TileOverlays", "Overlays"}
             settingValue = UserSettings.ReadSetting(settingName)
             ' An empty stored string cannot be told apart from a missing one, so the field keeps
             ' its current value. A setting saved as empty is therefore not restored as empty.
@@ -1603,6 +1601,7 @@ Class Options
         UserSettings.SaveSetting("FastObliqueOverlayNumPoints", _fastObliqueOverlayNumPoints)
         UserSettings.SaveSetting("BaseLayerPriority", _baseLayerPriority)
         UserSettings.SaveSetting("TileOverlays", _tileOverlays)
+        UserSettings.SaveSetting("Overlays", _overlays)
     End Sub
 
     Public Sub SaveLanguageSettings()
@@ -1688,7 +1687,7 @@ Class Options
         Dim tmpValue As Object
 
         Select Case SettingName.Trim.ToUpper 'HERE THE SETTINGS FROM THE INI FILE THAT ARE ASIGNED TO VARIABLES
-            Case "URBEXSERVER"
+            Case "MIVOLORSERVER"
                 _mivolorServer = SettingValue
             Case "USERTOKEN"
                 _userToken = SettingValue
@@ -1700,9 +1699,9 @@ Class Options
                 If Not tmpValue Is Nothing Then
                     _mapDataMode = CInt(tmpValue)
                 End If
-            Case "BLOMLOCALLIBPATH"
+            Case "FENTAFENLOCALLIBPATH"
                 _fentafenLocalLibPaths = SettingValue.PipeSplit
-            Case "BLOMLICENSEFILEPATH"
+            Case "FENTAFENLICENSEFILEPATH"
                 _fentafenLicenseFilePaths = SettingValue.PipeSplit
             Case "DISTANCEUNITS"
                 tmpValue = TryParseEnum(GetType(DistanceUnits), SettingValue)

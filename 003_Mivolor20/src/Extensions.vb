@@ -84,9 +84,7 @@ Public Module Extensions
 
   Function GetFullCacheFolder() As String
     Dim commonFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
-    Const FOLDER_NAME As String = "FentafenMIVOLOR2D\cache"
-
-    Dim path As String = IO.Path.Combine(commonFolder, FOLDER_NAME)
+    Dim path As String = IO.Path.Combine(commonFolder, "FentafenMIVOLOR2D", "cache")
     Return path
   End Function
 

@@ -38,8 +38,8 @@ Partial Public Class MivolorViewer
 
         ' The en-US format keeps '.' as the decimal separator whatever the current culture is, so
         ' 1234.5 is written as "1234.5" and not "1234,5". Entries are KEY=value lines separated by
-        ' vbNewLine.
-        LoadSettingsString("USERTOKEN=" & usertoken & vbNewLine & "LASTX=" & x.ToString(_numberFormat_EnUS) & vbNewLine & "LASTY=" & y.ToString(_numberFormat_EnUS))
+        ' vbNewLine. LASTX/LASTY are the point GoToCoord stored, in EPSG:3785 like every LastX/LastY.
+        LoadSettingsString("USERTOKEN=" & usertoken & vbNewLine & "LASTX=" & UserSettings.Settings.LastX.ToString(_numberFormat_EnUS) & vbNewLine & "LASTY=" & UserSettings.Settings.LastY.ToString(_numberFormat_EnUS))
     End Sub
 
     ''' <summary>
@@ -56,7 +56,10 @@ Partial Public Class MivolorViewer
         If Not shouldVerifyLicense OrElse resultVerify Then
             DataModeChanged(_activeviewframes, UserSettings.Settings)
 
+            ' The stored date filters, Year1 for ViewFrame1 through Year5 for ViewFrame5, as SetOptions applies them.
+            Dim years() As String = {UserSettings.Settings.Year1, UserSettings.Settings.Year2, UserSettings.Settings.Year3, UserSettings.Settings.Year4, UserSettings.Settings.Year5}
             For Each NextViewPort As ViewFrame In _activeviewframes
+                NextViewPort.SetDateFilter(years(NextViewPort.ViewIndex - 1))
                 For iLayer As Integer = 0 To NextViewPort.MapMain.GetLayerCount - 1
                     Dim layer As Mivolor.Controls.Layer = NextViewPort.MapMain.GetLayer(iLayer)
                 Next
@@ -389,7 +392,7 @@ Partial Public Class MivolorViewer
             Next
 
         Catch ex As Exception
-            Logger.WriteEntry(String.Format("{0} : {1} {2}", "MivolorViewer.vb", "DrawLayer", ex.ToString), "Error")
+            Logger.WriteEntry(String.Format("{0} : {1} {2}", "MivolorViewer.vb", "ClearLayer", ex.ToString), "Error")
         End Try
     End Sub
 
@@ -486,6 +489,9 @@ Partial Public Class MivolorViewer
                 If activeViews = False OrElse activeViews AndAlso IsViewActive(iView) = True Then
 
                     Dim layer As Mivolor.Controls.VectorLayer = FindVectorLayer(iView, layerName)
+                    ' Places the layer's features on the view's current image, for layers whose
+                    ' features are not transformed automatically. Views without the layer are skipped.
+                    If layer IsNot Nothing Then layer.TransformFeatures()
 
                 End If
             Next iView

@@ -169,6 +169,7 @@ Partial Public Class MivolorViewer
 
         Logger.WriteEntries(UserSettings.Settings.ToString.Split(New String() {vbCrLf}, StringSplitOptions.None), "Information")
         ChangeLanguage(UserSettings.Settings.Language)
+        LayerManagerStripButton.Checked = UserSettings.Settings.Overlays
         ChangeLayout(UserSettings.Settings.LayoutType)
         InitializeDefault(True)
 

@@ -272,8 +272,8 @@ Partial Public Class MivolorViewer
             Dim geographicText As Geometries.GeographicText
             Dim iStart, iEnd As Integer
             ' The GeographicText is built once, and the same instance is added to every matching
-            ' layer. x and y are used as given, without the reprojection that the line and ring
-            ' methods apply.
+            ' layer. x and y are reprojected from LinkEPSG like the other add methods' coordinates.
+            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, String.Empty)
             geographicText = New Geometries.GeographicText(New Geometries.Point(x, y), text)
 
             'nézet iterálása
@@ -430,8 +430,10 @@ Partial Public Class MivolorViewer
             If (Not tempFontstyle Is Nothing) Then fontstyleenum = tempFontstyle
 
             ' The character, color, font, offset, rotation and scale are all set before the symbol
-            ' is added, so a failure on any of them leaves _symbols unchanged.
-            symbol.Character = CChar(character)
+            ' is added, so a failure on any of them leaves _symbols unchanged. Two or more digits
+            ' give the character of that Unicode code: "35" is "#".
+            Dim code As Integer
+            symbol.Character = If(character.Length > 1 AndAlso Integer.TryParse(character, code), ChrW(code), CChar(character))
             symbol.Color = Color.FromArgb(a, r, g, b)
             symbol.Font = New Font(fontFamily, fontSize, fontstyleenum)
             symbol.Offset = New Drawing.Point(offsetX, offsetY)
@@ -849,12 +851,15 @@ Partial Public Class MivolorViewer
             fontstyleenum = Drawing.FontStyle.Regular
             If (Not tempFontstyle Is Nothing) Then fontstyleenum = tempFontstyle
 
-            symbol.Character = CChar(character)
+            ' Two or more digits give the character of that Unicode code, as in the feature style.
+            Dim code As Integer
+            symbol.Character = If(character.Length > 1 AndAlso Integer.TryParse(character, code), ChrW(code), CChar(character))
             symbol.Color = Color.FromArgb(a, r, g, b)
             symbol.Font = New Font(fontFamily, fontSize, fontstyleenum)
             symbol.Offset = New Drawing.Point(offsetX, offsetY)
             symbol.Rotation = rotation
-            symbol.Scale = scale
+            ' Percent to factor, as in the feature style.
+            symbol.Scale = scale / 100
 
             Dim iStart, iEnd As Integer
             iStart = 1

@@ -16,7 +16,8 @@ Partial Public Class MivolorViewer
             ' gets a symbol.
             Dim newSymbol As New BitmapSymbol(CType(Bitmap.FromFile(path), Bitmap), rotation, transparency / 100)
             newSymbol.Offset = New Point(offsetX, offsetY)
-            newSymbol.Scale = scale
+            ' Scale is a percentage too: 150 becomes 1.5.
+            newSymbol.Scale = scale / 100
             Dim startIndex, endIndex As Integer
             startIndex = 1
             endIndex = 5
@@ -58,7 +59,7 @@ Partial Public Class MivolorViewer
             Dim newSymbol As New SimpleSymbol(iconType, New Size(width, height), New List(Of Pen)(New Pen() {New Pen(Color.FromArgb(a, r, g, b))}), New List(Of Brush)(New Brush() {New SolidBrush(Color.FromArgb(a, r, g, b))}))
             newSymbol.Offset = New Point(offsetX, offsetY)
             newSymbol.Rotation = rotation
-            newSymbol.Scale = scale
+            newSymbol.Scale = scale / 100
             Dim startIndex, endIndex As Integer
             startIndex = 1
             endIndex = 5
@@ -524,7 +525,7 @@ Partial Public Class MivolorViewer
             Case "XYStripButton"
                 ' The dialog opens on the last accepted coordinate. _c changes only when the user
                 ' confirms with OK.
-                Dim cf As New CoordinateForm(_c)
+                Dim cf As New CoordinateForm(New Coordinates(_c.Y, _c.X, _c.EPSG, _c.EPSGName, _c.EPSGParams))
                 If cf.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     GoToCoord(cf.Coordinates.X, cf.Coordinates.Y, cf.Coordinates.EPSG, cf.Coordinates.EPSGName, cf.Coordinates.EPSGParams)
                     _c.CopyValues(cf.Coordinates.Y, cf.Coordinates.X, cf.Coordinates.EPSG, cf.Coordinates.EPSGName, cf.Coordinates.EPSGParams)
@@ -560,6 +561,7 @@ Partial Public Class MivolorViewer
         ' The setting is stored before the event is raised, so handlers that read UserSettings
         ' already see the new value.
         UserSettings.Settings.Overlays = LayerManagerStripButton.Checked
+        UserSettings.SaveSetting("Overlays", UserSettings.Settings.Overlays)
         Logger.WriteEntry("Raising event OverlaysPermissionChanged " & UserSettings.Settings.Overlays, "Information")
         RaiseEvent OverlaysPermissionChanged(UserSettings.Settings.Overlays)
     End Sub

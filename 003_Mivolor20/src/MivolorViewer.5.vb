@@ -481,9 +481,9 @@ Partial Public Class MivolorViewer
         Dim chBaseMapLayer As Boolean = Not UserSettings.Settings.BaseLayerPriority = opt.BaseLayerPriority
 
         If chLinkP Then
-            ''This function updates the references of the map to the new system
-            For Each activeView As ViewFrame In _activeviewframes
-                activeView.UpdateExtents(UserSettings.Settings.LinkEPSG,
+            ''This function updates the references of the map to the new system, hidden frames too
+            For Each frame As ViewFrame In _viewframes
+                frame.UpdateExtents(UserSettings.Settings.LinkEPSG,
                                    opt.LinkEPSG,
                                    UserSettings.Settings.LinkEPSGParams,
                                    opt.LinkEPSGParams)

@@ -301,7 +301,7 @@ Partial Public Class MivolorViewer
                 lst.Add(newsym)
             ElseIf TypeOf sym Is BitmapSymbol Then
                 Dim bsym As BitmapSymbol = DirectCast(sym, BitmapSymbol)
-                Dim newsym As New BitmapSymbol(bsym.Image)
+                Dim newsym As New BitmapSymbol(bsym.Image, bsym.Rotation, bsym.Transparency)
                 newsym.Offset = bsym.Offset
                 newsym.Rotation = bsym.Rotation
                 newsym.Scale = bsym.Scale

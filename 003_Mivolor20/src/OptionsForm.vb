@@ -791,7 +791,7 @@ Friend Class OptionsForm
 
         Try
             Dim loader As BSDKW.BDataLoader = BSDK.CreateNewDataLoader()
-            loader.AddDataSource(DataSourceFlags.RegisteredUrl, String.Format("blomurbex3dserver:{0}", UserSettings.Settings.UserToken))
+            loader.AddDataSource(DataSourceFlags.RegisteredUrl, String.Format("blomurbex3dserver:{0}", _opt.UserToken))
             Dim dataInfo() As AvailableData = Nothing
             loader.GetAvailableData(dataInfo, BLdatatype.BLayer)
             For Each data As AvailableData In dataInfo

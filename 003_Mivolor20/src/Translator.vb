@@ -432,6 +432,8 @@ Class Translator
 
             OptionsForm8 = GetTranslation("OptionsForm8", "Select folder for logs:")
 
+            CoordinateForm1 = GetTranslation("CoordinateForm1", "Numeric value required")
+
             ProjectorError1 = GetTranslation("ProjectorError1", "no arguments in initialization list")
             ProjectorError10 = GetTranslation("ProjectorError10", "reciprocal flattening (1/f) = 0")
             ProjectorError11 = GetTranslation("ProjectorError11", "|radius reference latitude| > 90")

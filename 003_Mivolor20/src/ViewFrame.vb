@@ -235,7 +235,7 @@ Public Class ViewFrame
         Dim cX As Double = e.CenterXY.X
         Dim cY As Double = e.CenterXY.Y
 
-        If cX <> Me.Mercatorcenterx AndAlso cY <> Me.Mercatorcentery Then
+        If cX <> Me.Mercatorcenterx OrElse cY <> Me.Mercatorcentery Then
             Me.Mercatorcenterx = cX
             Me.Mercatorcentery = cY
             RaiseEvent MercatorCenterChanged(Me.Mercatorcenterx, Me.Mercatorcentery, _viewIndex)
@@ -399,11 +399,12 @@ Public Class ViewFrame
                 ' The translation key is built from the first letter of the orientation name. For
                 ' example, Normal gives "ImagePropertiesN". A new orientation value needs a
                 ' matching key.
-                Dim orientation As String = Translator.GetTranslation("ImageProperties" & Me.MapMain.Orientation.ToString.ToUpper.Substring(0, 1))
+                Dim key As String = "ImageProperties" & Me.MapMain.Orientation.ToString.ToUpper.Substring(0, 1)
+                Dim orientation As String = Translator.GetTranslation(key, GetType(Translator).GetField(key)?.GetValue(Nothing))
                 ' In map view, any orientation other than Bright_Normal gets the extra "O" suffix
                 ' appended to its text.
                 If Me.MapMain.View = ViewType.Map AndAlso Me.MapMain.Orientation <> OrientationType.Bright_Normal Then
-                    orientation = orientation & " - " & Translator.GetTranslation("ImagePropertiesO")
+                    orientation = orientation & " - " & Translator.GetTranslation("ImagePropertiesO", Translator.ImagePropertiesO)
                 End If
                 image3785.Append(Translator.ImageProperties9 & orientation & vbCrLf)
             End If

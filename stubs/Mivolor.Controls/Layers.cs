@@ -184,6 +184,9 @@ namespace Mivolor.Controls
             Map.OnLayerChanged(this);
         }
 
+        /// <summary>Fits the features to the view's current image. The stand-in's oblique images lie in the map plane (EPSG:3785), so the features keep their coordinates and are drawn again.</summary>
+        public void TransformFeatures() => Map.Invalidate();
+
         internal override void Render(Graphics g)
         {
             foreach (Feature f in _features) Render(g, f, f.Geometry);

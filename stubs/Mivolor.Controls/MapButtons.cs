@@ -98,19 +98,15 @@ namespace Mivolor.Controls
         }
     }
 
-    /// <summary>A measuring button: its value is in metres (m²) or, for ImperialSystem, feet (ft²).</summary>
+    /// <summary>A measuring button: its value is always metric (metres, m², degrees); the viewer converts it for display.</summary>
     public abstract class MeasureMapButton : MapButton
     {
-        private const double FeetPerMetre = 3.2808399;
         private const double EarthRadius = 6378137;
 
         protected MeasureMapButton(Map map) : base(map) { }
 
+        /// <summary>Kept for the caller; the stand-in's values do not depend on it.</summary>
         public SystemOfUnits SystemOfUnits { get; set; }
-
-        protected double Linear(double metres) => SystemOfUnits == SystemOfUnits.ImperialSystem ? metres * FeetPerMetre : metres;
-
-        protected double Square(double squareMetres) => SystemOfUnits == SystemOfUnits.ImperialSystem ? squareMetres * FeetPerMetre * FeetPerMetre : squareMetres;
 
         /// <summary>Latitude in radians of an EPSG:3785 northing.</summary>
         protected static double Latitude(double y) => 2 * Math.Atan(Math.Exp(y / EarthRadius)) - Math.PI / 2;
@@ -215,7 +211,7 @@ namespace Mivolor.Controls
             AddFeature(new LineString(Points(clicks)));
             double metres = 0;
             for (int i = 1; i < clicks.Count; i++) metres += GroundDistance(clicks[i - 1], clicks[i]);
-            OnLengthMeasured?.Invoke(this, new SingleValueMeasuredEventArgs(Linear(metres)));
+            OnLengthMeasured?.Invoke(this, new SingleValueMeasuredEventArgs(metres));
         }
     }
 
@@ -232,7 +228,7 @@ namespace Mivolor.Controls
         protected override void Complete(List<XY> clicks)
         {
             AddFeature(new Polygon(new LinearRing(Points(clicks))));
-            OnAreaMeasured?.Invoke(this, new SingleValueMeasuredEventArgs(Square(GroundArea(clicks))));
+            OnAreaMeasured?.Invoke(this, new SingleValueMeasuredEventArgs(GroundArea(clicks)));
         }
     }
 
@@ -277,7 +273,7 @@ namespace Mivolor.Controls
             double look = ((int)Map.Orientation % 4) * Math.PI / 2;   // NORTH 0, EAST 90, SOUTH 180, WEST 270 degrees
             double along = (clicks[1].X - clicks[0].X) * Math.Sin(look) + (clicks[1].Y - clicks[0].Y) * Math.Cos(look);
             double ground = along * Math.Cos(Latitude((clicks[0].Y + clicks[1].Y) / 2));
-            HeightMeasured?.Invoke(this, new SingleValueMeasuredEventArgs(Linear(ground / Math.Tan(Map.CameraTiltDegrees * Math.PI / 180))));
+            HeightMeasured?.Invoke(this, new SingleValueMeasuredEventArgs(ground / Math.Tan(Map.CameraTiltDegrees * Math.PI / 180)));
         }
     }
 
@@ -295,7 +291,7 @@ namespace Mivolor.Controls
         protected override void Complete(List<XY> clicks)
         {
             AddFeature(new GPoint(clicks[0].X, clicks[0].Y));
-            ElevationMeasured?.Invoke(this, new SingleValueMeasuredEventArgs(Linear(TerrainHeight)));
+            ElevationMeasured?.Invoke(this, new SingleValueMeasuredEventArgs(TerrainHeight));
         }
     }
 }

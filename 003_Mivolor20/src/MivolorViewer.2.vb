@@ -304,9 +304,9 @@ Partial Public Class MivolorViewer
                     If layername = String.Empty Then Continue For
                     If exceptMeasurements = True AndAlso layername = "Measurements" Then Continue For
                     If exceptTileLayers = True AndAlso TypeOf _viewframes(i - 1).MapMain.GetLayer(iLayer) Is Mivolor.Controls.MossaicImageryLayer Then Continue For
-                    ' The activeViews filter was already applied above, so passing True here does
-                    ' not drop any view that is being processed.
-                    RemoveLayer(layername, i, True)
+                    ' The activeViews filter was already applied above, so False here keeps the
+                    ' hidden views that are being processed.
+                    RemoveLayer(layername, i, False)
                 Next
             End If
         Next

@@ -28,14 +28,15 @@ namespace AlvaVo.Tests
         private static void Click(Control control, int x, int y)
         {
             var e = new MouseEventArgs(MouseButtons.Left, 1, x, y, 0);
-            foreach (string m in new[] { "OnMouseDown", "OnMouseUp", "OnMouseClick" })
+            foreach (string m in new[] { "OnMouseMove", "OnMouseDown", "OnMouseUp", "OnMouseClick" })
                 control.GetType().GetMethod(m, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(control, new object[] { e });
         }
 
         private static void Click(ToolStripItem item) =>
             Click(item.Owner, item.Bounds.X + item.Bounds.Width / 2, item.Bounds.Y + item.Bounds.Height / 2);
 
-        // Opens the shared viewer with these settings for one test; then the viewer and the registry get their values back.
+        // Opens the shared viewer with these settings for one test; then the viewer and the registry get
+        // their values back, and the viewer is hidden again for the next test's host to show it.
         private static void WithSettings(string[] settings, Action<MivolorViewer> test)
         {
             Controller.ShowViewerForm((int)Host.Handle, 1500);
@@ -57,6 +58,7 @@ namespace AlvaVo.Tests
                     foreach (string n in key.GetValueNames().Except(saved.Keys).ToList()) key.DeleteValue(n);
                     foreach (var p in saved) key.SetValue(p.Key, p.Value);
                 }
+                viewer.FindForm().Hide();
             }
         }
 
@@ -69,19 +71,19 @@ namespace AlvaVo.Tests
                 Assert.Equal("Dual", Controller.GetLayout());
                 Assert.Equal(new[] { true, false, true, true, false }, new[] { Controller.IsActive(1), Controller.IsActive(2), Controller.IsMainView(3), Controller.IsCenterViewAtMap(), Controller.ShowVisibleExtents() });
                 Assert.Equal(new[] { "MOSAIC", "DISCRETE" }, new[] { Controller.GetViewType(1), Controller.GetViewType(3) });
-                double x = Controller.GetVisibleULx(3) + 1, y = Controller.GetVisibleULy(3);
+                Controller.GoToCoord((int)Host.Handle, 1500, 10.5, 55.5);
                 Controller.GetExtentChanged(3);
 
-                Assert.True(Controller.GoToCoord((int)Host.Handle, 1500, x, y));
+                Assert.True(Controller.GoToCoord((int)Host.Handle, 1500, 11.5, 55.5));
                 Assert.Equal(new[] { true, false }, new[] { Controller.GetExtentChanged(3), Controller.GetExtentChanged(3) });
-                Assert.Equal(x, Controller.GetLastSelectedX(), 6);
+                Assert.Equal(11.5, Controller.GetLastSelectedX(), 6);
                 Assert.Matches(@"^N\d+_\d+_\d{6}$", Controller.GetObliqueName(3));
-                Assert.InRange(x, Controller.GetTotalULx(3), Controller.GetTotalLRx(3));
-                Assert.InRange(y, Controller.GetTotalLRy(3), Controller.GetTotalULy(3));
+                Assert.InRange(11.5, Controller.GetTotalULx(3), Controller.GetTotalLRx(3));
+                Assert.InRange(55.5, Controller.GetTotalLRy(3), Controller.GetTotalULy(3));
                 Assert.Equal(0.0, Controller.GetTotalULx(6));
                 // A pan along one axis moves the main view's centre as well.
-                Controller.GoToCoord((int)Host.Handle, 1500, x + 0.01, y);
-                Assert.Equal(x + 0.01, Controller.GetMainViewCenterX(), 6);
+                Controller.GoToCoord((int)Host.Handle, 1500, 11.51, 55.5);
+                Assert.Equal(11.51, Controller.GetMainViewCenterX(), 6);
 
                 ToolStripItem bearing = All(viewer).OfType<ToolStrip>().Single(t => t.Name == "toolStrip1").Items["BearingStripButton"];
                 Control map = All(All(viewer).OfType<ViewFrame>().Single(f => f.ViewIndex == 1)).Single(c => c.GetType().Name == "Map");

@@ -144,11 +144,11 @@ Public Class HostApiLayerTests
                 Vertexes(v, -20, 70, 20, 70, 20, 110, -20, 110)
                 v.AddInteriorRingFromVertexes(3)
                 v.EndPolygon("F", 3, True, False)
-                Dim a As Double() = LonLat(v, -150, 0), b As Double() = LonLat(v, -100, -120), c As Double() = LonLat(v, 100, -120), t As Double() = LonLat(v, 150, -200)
+                Dim a As Double() = LonLat(v, -150, 0), b As Double() = LonLat(v, -100, -120), c As Double() = LonLat(v, 100, -120), t As Double() = LonLat(v, 150, -200), w As Double() = LonLat(v, 150, 0)
                 v.AddPoints({a(0)}, {a(1)}, "F", 3, True, False)
                 v.AddPolyline({b(0), c(0)}, {b(1), c(1)}, "F", 3, True, False)
                 v.AddText("F", 3, True, t(0), t(1), "MMM", False)
-                v.AddVectorWKT("F", 3, True, String.Format(Globalization.CultureInfo.InvariantCulture, "POINT({0} {1})", LonLat(v, 150, 0)(0), LonLat(v, 150, 0)(1)), False)
+                v.AddVectorWKT("F", 3, True, String.Format(Globalization.CultureInfo.InvariantCulture, "POINT({0} {1})", w(0), w(1)), False)
                 Assert.Equal(9, v.GetFeatureCount("F", 3))
 
                 Dim img As Bitmap = CType(Frame3(v).GetImage(), Bitmap)

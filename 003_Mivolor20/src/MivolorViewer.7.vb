@@ -133,7 +133,7 @@ Partial Public Class MivolorViewer
 #Region "measure"
 
     Private Sub OnLocationMeasured(ByVal sender As Object, ByVal e As PointMeasuredEventArgs)
-        RaiseEvent LocationMeasured(e.X, e.Y, UserSettings.Settings.Table, UserSettings.Settings.ColumnArea)
+        RaiseEvent LocationMeasured(e.X, e.Y, UserSettings.Settings.Table, UserSettings.Settings.ColumnX)
     End Sub
 
     Private Sub OnAreaMeasured(ByVal sender As Object, ByVal e As SingleValueMeasuredEventArgs)

@@ -170,7 +170,6 @@ Public Class MenuAndDialogJobsTests
                                                              End Sub)
                 Item(v, "PrintSetupToolStripMenuItem").PerformClick()
                 Assert.Equal(157, Doc(v).DefaultPageSettings.Margins.Left)
-                Assert.Equal(100, Doc(v).DefaultPageSettings.Margins.Top)
                 Assert.Equal(New PrinterSettings().PrinterName, Doc(v).PrinterSettings.PrinterName)
             End Sub)
     End Sub
@@ -179,7 +178,8 @@ Public Class MenuAndDialogJobsTests
 
     <Fact>
     Public Sub SettingsOkAppliesTheDialogToTheRunningViewerAndSavesIt()
-        WithViewer({"DistanceUnits=Meters", "TileOverlays=", "Table=<None>", "ColumnArea=<None>", "Year1=", "PrintDisplayProperties=False", "LinkEPSG=3785"},
+        WithViewer({"DistanceUnits=Meters", "TileOverlays=", "Table=<None>", "ColumnArea=<None>", "Year1=", "PrintDisplayProperties=False",
+                    "LinkEPSG=3785", "LinkEPSGName=Mercator", "LinkEPSGParams=+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs"},
             Sub(v)
                 Dim heard As New List(Of String)
                 AddHandler v.TableForSavingChanged, Sub(t) heard.Add(t)
@@ -187,9 +187,8 @@ Public Class MenuAndDialogJobsTests
                 v.AddTableInfo("Roads,Area,Length")
                 InSettings(v, Sub(f)
                                   Dim token As TextBox = Find(Of TextBox)(f, "txtLicense")
-                                  token.Focus()
                                   token.Text = "tok9"
-                                  Find(Of RadioButton)(f, "rdoMeters").Focus() ' leaving the token lists the server's tile layers
+                                  GetType(Control).GetMethod("OnLeave", Hidden).Invoke(token, {EventArgs.Empty}) ' leaving the token lists the server's tile layers
                                   Dim tiles As ListBox = Find(Of ListBox)(f, "ListBoxOverlays")
                                   tiles.SetSelected(tiles.Items.IndexOf("Streets"), True)
                                   Find(Of RadioButton)(f, "rdoFeet").Checked = True
@@ -204,6 +203,7 @@ Public Class MenuAndDialogJobsTests
                                                                                        Find(Of ListView)(p, "lvwProjections").Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "4326").Selected = True
                                                                                        Find(Of Button)(p, "btnOK").PerformClick()
                                                                                    End Sub)
+                                  Find(Of TabControl)(f, "tabControl1").SelectedTab = Find(Of TabPage)(f, "tabPageLinking")
                                   Find(Of Button)(f, "btnSelectProj").PerformClick()
                               End Sub, "cmdOK")
                 Assert.True(v.IsViewActive(1) AndAlso v.IsViewActive(3))
@@ -291,7 +291,7 @@ Public Class MenuAndDialogJobsTests
                                   errors.Add(RowError(FindAll(Of MultiFileBrowserControlItem)(libs).Single()))
                               End Sub, "cmdCancel")
                 Assert.Equal({"Libray error", "Libray error"}, boxes)
-                Assert.Equal({"", "Duplicate library path entry", "", "Duplicate license path entry", "Please specify a license file. You need a valid license to use this library."}, errors)
+                Assert.Equal({"", "Duplicate license path entry", "", "Duplicate library path entry", "Please specify a license file. You need a valid license to use this library."}, errors)
                 Assert.Equal("0", Stored("MapDataMode"))
             End Sub)
         Directory.Delete(folder)

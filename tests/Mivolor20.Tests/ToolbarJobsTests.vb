@@ -9,6 +9,10 @@ Imports Xunit
 Public Class ToolbarJobsTests
 
     Private Const Key As String = "Software\Fentafen\Mivolor 2.0"
+    Private Const Ft As Double = 3.2808399
+    Private Shared ReadOnly Measuring As String() = {"LayoutType=Dual", "DualViewFrame1Mode=ORTHO", "DualViewFrame1Zoom=18", "DualViewFrame3Mode=NORTH", "DualViewFrame3Zoom=18",
+        "DistanceUnits=Feet", "LocationProj=Other", "Table=Parcels", "ColumnDistance=Len", "ColumnArea=Surface", "ColumnBearing=Azimuth", "ColumnHeight=H", "ColumnElevation=Z", "ColumnX=East", "ColumnY=North"}
+    Private Shared ReadOnly Wgs84Link As String() = {"LinkEPSG=4326", "LinkEPSGName=WGS 84", "LinkEPSGParams=+proj=longlat +ellps=WGS84 +datum=WGS84 +no_defs"}
 
     Private Shared Function FindAll(Of T As Control)(ByVal parent As Control) As List(Of T)
         Dim found As New List(Of T)
@@ -31,9 +35,27 @@ Public Class ToolbarJobsTests
         Return FindAll(Of StatusStrip)(Frame(v, view)).Single().Items("toolStripStatusMeasure").Text
     End Function
 
+    Private Shared Function Items(ByVal c As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
+        Return c.Cast(Of ToolStripItem)().SelectMany(Function(i) {i}.Concat(If(TypeOf i Is ToolStripDropDownItem, Items(DirectCast(i, ToolStripDropDownItem).DropDownItems), {})))
+    End Function
+
+    ' A toolbar button or menu item of the viewer by name.
     Private Shared Function Item(ByVal v As MivolorViewer, ByVal name As String) As ToolStripItem
-        Dim bar As ToolStrip = FindAll(Of ToolStrip)(v).Single(Function(x) x.Name = "toolStrip1")
-        Return bar.Items.Find(name, True).Single()
+        Return Items(FindAll(Of ToolStrip)(v).Single(Function(x) x.Name = "toolStrip1").Items).Single(Function(i) i.Name = name)
+    End Function
+
+    ' Clicks a toolbar button through the toolbar's own mouse handlers (under Mono PerformClick
+    ' raises the button's Click but not the toolbar's ItemClicked).
+    Private Shared Sub Press(ByVal v As MivolorViewer, ByVal name As String)
+        Dim b As ToolStripItem = Item(v, name)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, b.Bounds.X + b.Width \ 2, b.Bounds.Y + b.Height \ 2, 0)
+        For Each s As String In {"OnMouseMove", "OnMouseDown", "OnMouseUp"}
+            GetType(ToolStrip).GetMethod(s, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b.Owner, {e})
+        Next
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
+        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
     End Function
 
     Private Shared Function Stored(ByVal name As String) As String
@@ -61,22 +83,40 @@ Public Class ToolbarJobsTests
         t.Start()
     End Sub
 
+    Private Shared Function OpenViewer() As MivolorViewer
+        Dim f As New Form With {.Width = 1000, .Height = 700}
+        Dim v As New MivolorViewer With {.Dock = DockStyle.Fill}
+        f.Controls.Add(v)
+        f.Show()
+        Application.DoEvents()
+        Return v
+    End Function
+
+    ' Points HKLM Path at the shipped epsg file's folder for the test, then puts it back.
+    Private Shared Sub WithShippedEpsg(ByVal test As Action)
+        Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey(Key)
+        Dim saved As Object = k.GetValue("Path")
+        k.SetValue("Path", IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../003_Mivolor20/src")))
+        Try
+            test()
+        Finally
+            If saved Is Nothing Then k.DeleteValue("Path") Else k.SetValue("Path", saved)
+            k.Close()
+        End Try
+    End Sub
+
     ' Stores the given Name=value settings, opens a viewer on them, runs the test and then puts the
     ' stored settings back as they were.
     Private Shared Sub WithViewer(ByVal settings As String(), ByVal test As Action(Of MivolorViewer))
         Dim k As RegistryKey = Registry.CurrentUser.CreateSubKey(Key)
         Dim saved As Dictionary(Of String, Object) = k.GetValueNames().ToDictionary(Function(n) n, Function(n) k.GetValue(n))
-        For Each s As String In settings.Concat({"Language=en", "LastX=1491681.18", "LastY=6891041.72"})
+        For Each s As String In settings.Concat({"Language=en", "MapDataMode=FentafenMivolor", "LastX=1491681.1766", "LastY=6891041.7239"})
             k.SetValue(s.Substring(0, s.IndexOf("="c)), s.Substring(s.IndexOf("="c) + 1))
         Next
         k.Close()
         Try
-            Using f As New Form With {.Width = 1000, .Height = 700}
-                Dim v As New MivolorViewer With {.Dock = DockStyle.Fill}
-                f.Controls.Add(v)
-                f.Show()
-                Application.DoEvents()
-                test(v)
+            Using f As Form = OpenViewer().FindForm()
+                test(DirectCast(f.Controls(0), MivolorViewer))
             End Using
         Finally
             k = Registry.CurrentUser.CreateSubKey(Key)
@@ -97,13 +137,202 @@ Public Class ToolbarJobsTests
                 Dim zooms As New List(Of String)
                 AddHandler v.ZoomChanged, Sub(z, i) zooms.Add(i & ":" & z)
                 Dim before As Integer() = {1, 2, 3, 4, 5}.Select(Function(i) MapOf(v, i).OrthoZoom).ToArray()
-                Item(v, "ZoomInStripButton").PerformClick()
+                Press(v, "ZoomInStripButton")
                 Assert.Equal(before.Select(Function(z) z + 1), {1, 2, 3, 4, 5}.Select(Function(i) MapOf(v, i).OrthoZoom))
                 Assert.Contains("1:17", zooms)
                 Assert.Contains("3:19", zooms)
                 Assert.Equal({"17", "19"}, {Stored("DualViewFrame1Zoom"), Stored("DualViewFrame3Zoom")})
-                Item(v, "ZoomOutStripButton").PerformClick()
+                Press(v, "ZoomOutStripButton")
                 Assert.Equal({"16", "18"}, {Stored("DualViewFrame1Zoom"), Stored("DualViewFrame3Zoom")})
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LayoutMenuShowsTheViewsMovesTheCheckAndSavesAndRestoresLayoutAndSplitters()
+        WithViewer({"LayoutType=Mono", "PentaSplitContainer1=30"},
+            Sub(v)
+                Dim layouts As New List(Of String)
+                AddHandler v.LayoutChanged, Sub(l) layouts.Add(l)
+                DirectCast(Item(v, "PentaViewToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+                Assert.Equal({1, 2, 3, 4, 5}, FindAll(Of ViewFrame)(v).Where(Function(f) f.Visible).Select(Function(f) f.ViewIndex).OrderBy(Function(i) i))
+                Assert.True(DirectCast(Item(v, "PentaViewToolStripMenuItem"), ToolStripMenuItem).Checked)
+                Assert.False(DirectCast(Item(v, "SingleToolStripMenuItem"), ToolStripMenuItem).Checked)
+                Assert.Equal({"Penta"}, layouts)
+                Assert.Equal("Penta", Stored("LayoutType"))
+                Dim split As SplitContainer = FindAll(Of SplitContainer)(v).Single(Function(c) c.Name = "SplitContainer1")
+                Assert.InRange(split.SplitterDistance, v.Width * 0.3 - 3, v.Width * 0.3 + 3)
+                ' A dragged splitter is saved as a percentage and a new viewer opens on it.
+                split.SplitterDistance = 420
+                Assert.Equal(420 / v.Width * 100, Double.Parse(Stored("PentaSplitContainer1"), Globalization.CultureInfo.InvariantCulture), 6)
+                Using again As Form = OpenViewer().FindForm()
+                    Assert.True(DirectCast(again.Controls(0), MivolorViewer).IsViewActive(1))
+                    Assert.InRange(FindAll(Of SplitContainer)(again).Single(Function(c) c.Name = "SplitContainer1").SplitterDistance, 417, 423)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GoToXyPicksAShippedProjectionRefusesANonNumberAndPansEveryActiveView()
+        WithShippedEpsg(Sub() WithViewer({"LayoutType=Dual", "EPSGMostUsed=3785"}.Concat(Wgs84Link).ToArray(),
+            Sub(v)
+                Dim selected As Double() = Nothing, listed As Integer, refused As String = Nothing
+                AddHandler v.SelectedPointChanged, Sub(x, y) selected = {x, y}
+                WhenShown("CoordinateForm", Sub(c)
+                    WhenShown("ProjectionForm", Sub(p)
+                        Ctl(Of ComboBox)(p, "cmbMode").SelectedIndex = 0
+                        listed = Ctl(Of ListView)(p, "lvwProjections").Items.Count
+                        Ctl(Of ListView)(p, "lvwProjections").Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "4326").Selected = True
+                        Ctl(Of Button)(p, "btnOK").PerformClick()
+                    End Sub)
+                    Ctl(Of Button)(c, "btnSelectProj").PerformClick()
+                    Ctl(Of TextBox)(c, "txtLon").Text = "13.4 E"
+                    refused = CType(c.GetType().GetProperty("errorProvider1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(c), ErrorProvider).GetError(Ctl(Of TextBox)(c, "txtLon")) & Ctl(Of Button)(c, "btnOK").Enabled
+                    Ctl(Of TextBox)(c, "txtLon").Text = "13.4"
+                    Ctl(Of TextBox)(c, "txtLat").Text = "52.5"
+                    Ctl(Of Button)(c, "btnOK").PerformClick()
+                End Sub)
+                Press(v, "XYStripButton")
+                Assert.Equal(IO.File.ReadLines(IO.Path.Combine(Registry.LocalMachine.OpenSubKey(Key).GetValue("Path"), "epsg")).Count(Function(l) l.StartsWith("<")), listed)
+                Assert.Equal("Numeric value requiredFalse", refused)
+                Assert.Equal({13.4, 52.5}, selected.Select(Function(d) Math.Round(d, 6)))
+                Dim mercator As New XY(13.4 * Math.PI / 180 * 6378137, 6378137 * Math.Log(Math.Tan(Math.PI / 4 + 52.5 * Math.PI / 360)))
+                For Each view As Integer In {1, 3}
+                    Assert.Equal(mercator.X, MapOf(v, view).WorldPoint.X, 3)
+                    Assert.Equal(mercator.Y, MapOf(v, view).WorldPoint.Y, 3)
+                Next
+                Assert.Equal("3785;4326", Stored("EPSGMostUsed"))
+            End Sub))
+    End Sub
+
+    <Fact>
+    Public Sub CancelledCoordinateDialogKeepsTheLastAcceptedPoint()
+        WithViewer({"LayoutType=Mono"},
+            Sub(v)
+                Dim shown As New List(Of String)
+                WhenShown("CoordinateForm", Sub(c)
+                                                shown.Add(Ctl(Of TextBox)(c, "txtLon").Text)
+                                                Ctl(Of TextBox)(c, "txtLon").Text = "99"
+                                                Ctl(Of Button)(c, "btnCancel").PerformClick()
+                                            End Sub)
+                Press(v, "XYStripButton")
+                WhenShown("CoordinateForm", Sub(c)
+                                                shown.Add(Ctl(Of TextBox)(c, "txtLon").Text)
+                                                Ctl(Of Button)(c, "btnCancel").PerformClick()
+                                            End Sub)
+                Press(v, "XYStripButton")
+                Assert.Equal({"1491681.1766", "1491681.1766"}, shown)
+            End Sub)
+    End Sub
+
+    ' Ground metres per screen pixel at zoom 18 where a map is centred.
+    Private Shared Function GroundPerPixel(ByVal m As Map) As Double
+        Return 156543.03392804097 / 2 ^ 18 * Math.Cos(2 * Math.Atan(Math.Exp(m.WorldPoint.Y / 6378137)) - Math.PI / 2)
+    End Function
+
+    <Fact>
+    Public Sub DistanceAreaAndBearingToolsMeasureOnEveryActiveViewAndShowFeetOnce()
+        WithViewer(Measuring.Concat(Wgs84Link).ToArray(),
+            Sub(v)
+                Dim told As New List(Of String), m1 As Map = MapOf(v, 1), m3 As Map = MapOf(v, 3), g As Double = GroundPerPixel(m1)
+                AddHandler v.DistanceMeasured, Sub(x, t, f) told.Add(String.Join(" ", Math.Round(x / (200 * g), 3), t, f))
+                AddHandler v.AreaMeasured, Sub(x, t, f) told.Add(String.Join(" ", Math.Round(x / (20000 * g * g), 3), t, f))
+                AddHandler v.BearingMeasured, Sub(x, t, f) told.Add(String.Join(" ", x, t, f))
+                Press(v, "DistanceStripButton")
+                ClickMap(m1, 100, 200) : ClickMap(m1, 300, 200, True)
+                Assert.Equal(String.Format(Globalization.CultureInfo.InvariantCulture, "Distance = {0:0.00} ft", 200 * g * Ft), Status(v, 1))
+                ClickMap(m3, 100, 200) : ClickMap(m3, 100, 150, True)
+                Press(v, "AreaStripButton")
+                Assert.Equal({False, True}, {"DistanceStripButton", "AreaStripButton"}.Select(Function(n) DirectCast(Item(v, n), ToolStripButton).Checked))
+                ClickMap(m1, 100, 100) : ClickMap(m1, 300, 100) : ClickMap(m1, 300, 300, True)
+                Assert.Matches("^Area = \d+\.\d{3} ft2$", Status(v, 1))
+                Assert.Equal(1, Double.Parse(Status(v, 1).Split(" "c)(2), Globalization.CultureInfo.InvariantCulture) / (20000 * g * g * Ft * Ft), 2)
+                Press(v, "BearingStripButton")
+                ClickMap(m1, 100, 100) : ClickMap(m1, 200, 100)
+                Assert.Equal("Bearing = 90.0 degrees", Status(v, 1))
+                Assert.Equal({"1 Parcels Len", "0.25 Parcels Len", "1 Parcels Surface", "90 Parcels Azimuth"}, told)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LocationHeightAndElevationToolsLabelTheMapAndTellTheHostWithTheSettingsFields()
+        WithViewer(Measuring.Concat(Wgs84Link).ToArray(),
+            Sub(v)
+                Dim told As New List(Of String), m1 As Map = MapOf(v, 1), m3 As Map = MapOf(v, 3)
+                AddHandler v.LocationMeasured, Sub(x, y, t, f) told.Add(String.Join(" ", Math.Round(x), Math.Round(y), t, f))
+                AddHandler v.LocationXMeasured, Sub(x, t, f) told.Add(String.Join(" ", Math.Round(x, 2), t, f))
+                AddHandler v.LocationYMeasured, Sub(y, t, f) told.Add(String.Join(" ", Math.Round(y, 2), t, f))
+                AddHandler v.HeightMeasured, Sub(x, t, f) told.Add(String.Join(" ", Math.Round(x / (100 * GroundPerPixel(m3)), 3), t, f))
+                AddHandler v.ElevationMeasured, Sub(x, t, f) told.Add(String.Join(" ", x, t, f))
+                Press(v, "LocationStripButton")
+                ClickMap(m1, m1.Width \ 2, m1.Height \ 2)
+                Assert.Equal(2, m1.GetDefaultMeasurementsLayer().FeatureCount)
+                Assert.Matches("^X = 149168\d\.\d\d Y = 689104\d\.\d\d \(Mercator\) +\| Lon = 13\.\d{6} º Lat = 52\.\d{6} º \(EPSG:4326\)$", Status(v, 1))
+                ' On the oblique view looking north a top 100 pixels further north than its foot.
+                Press(v, "HeightStripButton")
+                ClickMap(m3, 150, 250) : ClickMap(m3, 150, 150)
+                Assert.Equal(String.Format(Globalization.CultureInfo.InvariantCulture, "Height = {0:0.00} ft", 100 * GroundPerPixel(m3) * Ft), Status(v, 3))
+                Press(v, "ElevationStripButton")
+                ClickMap(m3, 10, 10)
+                Assert.Equal("Elevation = 0.00 ft", Status(v, 3))
+                Assert.Equal({"13.4 Parcels East", "52.5 Parcels North", "1491681 6891042 Parcels East", "1 Parcels H", "0 Parcels Z"}, told)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub EraserClearsTheActiveViewsMeasurementsAndReleasesTheLastTool()
+        WithViewer(Measuring,
+            Sub(v)
+                Dim m1 As Map = MapOf(v, 1), m3 As Map = MapOf(v, 3), distances As Integer
+                AddHandler v.DistanceMeasured, Sub(x, t, f) distances += 1
+                Press(v, "DistanceStripButton")
+                ClickMap(m1, 100, 100) : ClickMap(m1, 200, 100, True)
+                ClickMap(m3, 100, 100) : ClickMap(m3, 200, 100, True)
+                Press(v, "RubberStripButton")
+                Assert.Equal({0, 0}, {m1, m3}.Select(Function(m) m.GetDefaultMeasurementsLayer().FeatureCount))
+                Assert.False(DirectCast(Item(v, "DistanceStripButton"), ToolStripButton).Checked)
+                ClickMap(m1, 100, 100) : ClickMap(m1, 200, 100, True)
+                Assert.Equal(2, distances)
+                Assert.Equal(0, m1.GetDefaultMeasurementsLayer().FeatureCount)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportImageWritesAJpegPerActiveViewAndAWorldFileForOrthoViewsAndCancelWritesNothing()
+        Dim folder As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())).FullName
+        WithViewer({"LayoutType=Dual", "DualViewFrame1Mode=ORTHO", "DualViewFrame3Mode=EAST"},
+            Sub(v)
+                WhenShown("Save As", Sub(d) FindAll(Of Button)(d).Single(Function(b) b.Text = "Cancel").PerformClick())
+                DirectCast(Item(v, "ExportStripMenuItem"), ToolStripMenuItem).PerformClick()
+                Assert.Empty(IO.Directory.GetFiles(folder))
+                WhenShown("Save As", Sub(d)
+                                         FindAll(Of ComboBox)(d).First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "").Text = IO.Path.Combine(folder, "shot.jpg")
+                                         FindAll(Of Button)(d).Single(Function(b) b.Text = "Save").PerformClick()
+                                     End Sub)
+                DirectCast(Item(v, "ExportStripMenuItem"), ToolStripMenuItem).PerformClick()
+                Assert.Equal({"shot_view1_UNOBLIQUED.jgw", "shot_view1_UNOBLIQUED.jpg", "shot_view3_EAST.jpg"}, IO.Directory.GetFiles(folder).Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f))
+                Using image As Drawing.Image = Drawing.Image.FromFile(IO.Path.Combine(folder, "shot_view3_EAST.jpg"))
+                    Assert.Equal(MapOf(v, 3).Size, image.Size)
+                End Using
+                Dim world As Double() = IO.File.ReadAllLines(IO.Path.Combine(folder, "shot_view1_UNOBLIQUED.jgw")).Select(Function(l) Double.Parse(l, Globalization.CultureInfo.InvariantCulture)).ToArray()
+                Dim m As Map = MapOf(v, 1), pixel As Double = m.Extent.Width / m.Width
+                Assert.Equal({pixel, 0, 0, -pixel, m.Extent.Left + pixel / 2, m.Extent.Top - pixel / 2}.Select(Function(d) Math.Round(d, 6)), world.Select(Function(d) Math.Round(d, 6)))
+            End Sub)
+        IO.Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub SavingMeasurementsItemTogglesItsTextAndTellsTheHost()
+        WithViewer({},
+            Sub(v)
+                Dim told As New List(Of Boolean)
+                AddHandler v.SaveButtonChanged, Sub(c) told.Add(c)
+                Dim save As ToolStripItem = Item(v, "StartSavingMeasurementsToolStripMenuItem")
+                save.PerformClick()
+                Assert.Equal("Stop saving measurements", save.Text)
+                Assert.True(v.SaveButtonChecked)
+                save.PerformClick()
+                Assert.Equal("Start saving measurements", save.Text)
+                Assert.Equal({True, False}, told)
             End Sub)
     End Sub
 

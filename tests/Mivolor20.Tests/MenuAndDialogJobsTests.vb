@@ -148,11 +148,17 @@ Public Class MenuAndDialogJobsTests
         WithViewer({"LayoutType=Tri"},
             Sub(v)
                 Dim shown As PrintDocument = Nothing
-                WhenShown(Function(f) TypeOf f Is PrintPreviewDialog, Sub(f)
-                                                                        shown = DirectCast(f, PrintPreviewDialog).Document
-                                                                        f.Close()
-                                                                    End Sub)
+                ' Closes the preview, and before it the box Mono shows in it when no printer is installed.
+                Dim t As New Timer With {.Interval = 50}
+                AddHandler t.Tick, Sub()
+                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).OrderBy(Function(x) TypeOf x Is PrintPreviewDialog).ToList()
+                                           If TypeOf f Is PrintPreviewDialog Then shown = DirectCast(f, PrintPreviewDialog).Document
+                                           If TypeOf f Is PrintPreviewDialog OrElse f.GetType().Name = "MessageBoxForm" Then f.Close()
+                                       Next
+                                   End Sub
+                t.Start()
                 Item(v, "PrintPreviewToolStripMenuItem").PerformClick()
+                t.Dispose()
                 Assert.Same(Doc(v), shown)
                 Assert.Equal(3, Doc(v).FileNames.Length)
                 Assert.Equal(Frame(v, 5).GetImageProperties(), Doc(v).Texts(2))

@@ -184,7 +184,7 @@ Public Class MenuAndDialogJobsTests
 
     <Fact>
     Public Sub SettingsOkAppliesTheDialogToTheRunningViewerAndSavesIt()
-        WithViewer({"DistanceUnits=Meters", "TileOverlays=", "Table=<None>", "ColumnArea=<None>", "Year1=", "PrintDisplayProperties=False",
+        ToolbarJobsTests.WithShippedEpsg(Sub() WithViewer({"DistanceUnits=Meters", "TileOverlays=", "Table=<None>", "ColumnArea=<None>", "Year1=", "PrintDisplayProperties=False",
                     "LinkEPSG=3785", "LinkEPSGName=Mercator", "LinkEPSGParams=+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs"},
             Sub(v)
                 Dim heard As New List(Of String)
@@ -220,7 +220,7 @@ Public Class MenuAndDialogJobsTests
                 Assert.InRange(v.GetVisibleULx(3), -180, 180)
                 Assert.Equal({"tok9", "Feet", "Dual", "2012", "Roads", "Area", "True", "Warning", "Streets", "4326"},
                              {"UserToken", "DistanceUnits", "LayoutType", "Year1", "Table", "ColumnArea", "PrintDisplayProperties", "LogLevel", "TileOverlays", "LinkEPSG"}.Select(AddressOf Stored))
-            End Sub)
+            End Sub))
     End Sub
 
     <Fact>

@@ -93,7 +93,7 @@ Public Class ToolbarJobsTests
     End Function
 
     ' Points HKLM Path at the shipped epsg file's folder for the test, then puts it back.
-    Private Shared Sub WithShippedEpsg(ByVal test As Action)
+    Friend Shared Sub WithShippedEpsg(ByVal test As Action)
         Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey(Key)
         Dim saved As Object = k.GetValue("Path")
         k.SetValue("Path", IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../003_Mivolor20/src")))

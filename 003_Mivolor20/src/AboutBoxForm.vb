@@ -16,14 +16,19 @@ Friend Class AboutBoxForm
         panel.Controls.Add(btnOK)
         Me.Controls.Add(panel)
         Me.Text = String.Format(Translator.AboutBoxFormTitle, MachineSettings.ProductName)
-        Me.AcceptButton = btnOK
-        Me.AutoSize = True
-        Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        MakeDialog(Me, btnOK)
+    End Sub
+
+    ''' <summary>Makes form a fixed dialog that sizes itself to its content, opens centred on its owner and takes Enter as btnOK.</summary>
+    Friend Shared Sub MakeDialog(ByVal form As Form, ByVal btnOK As Button)
+        form.AcceptButton = btnOK
+        form.AutoSize = True
+        form.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
+        form.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        form.MaximizeBox = False
+        form.MinimizeBox = False
+        form.ShowInTaskbar = False
+        form.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
     End Sub
 
 End Class

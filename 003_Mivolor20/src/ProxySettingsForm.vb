@@ -36,15 +36,8 @@ Friend Class ProxySettingsForm
         txtPassword.Text = proxyPassword
 
         Me.Text = Translator.ProxySettingsFormTitle
-        Me.AcceptButton = btnOK
         Me.CancelButton = btnCancel
-        Me.AutoSize = True
-        Me.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowAndShrink
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
-        Me.MaximizeBox = False
-        Me.MinimizeBox = False
-        Me.ShowInTaskbar = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        AboutBoxForm.MakeDialog(Me, btnOK)
     End Sub
 
     Public ReadOnly Property ProxyNone() As Boolean

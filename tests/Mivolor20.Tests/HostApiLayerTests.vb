@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports System.Drawing.Drawing2D
-Imports Microsoft.Win32
 Imports Mivolor.Controls
 Imports Mivolor20
 Imports Xunit
@@ -9,27 +8,16 @@ Imports Xunit
 ' link projection WGS 84 and the single view layout (view 3 shown, views 1, 2, 4 and 5 hidden).
 Public Class HostApiLayerTests
 
-    Private Shared Function FindAll(Of T As Control)(ByVal parent As Control) As List(Of T)
-        Dim found As New List(Of T)
-        For Each c As Control In parent.Controls
-            If TypeOf c Is T Then found.Add(DirectCast(c, T))
-            found.AddRange(FindAll(Of T)(c))
-        Next
-        Return found
-    End Function
-
-    Private Shared Function Frame3(ByVal v As MivolorViewer) As ViewFrame
-        Return FindAll(Of ViewFrame)(v).Single(Function(f) f.ViewIndex = 3)
-    End Function
+    Private Shared ReadOnly Wgs84Mono As String() = Wgs84Link.Concat({"LayoutType=Mono"}).ToArray()
 
     Private Shared Function Layer3(ByVal v As MivolorViewer, ByVal name As String) As VectorLayer
-        Dim map As Map = FindAll(Of Map)(Frame3(v)).Single()
+        Dim map As Map = MapOf(v, 3)
         Return Enumerable.Range(0, map.GetLayerCount()).Select(AddressOf map.GetLayer).OfType(Of VectorLayer)().Single(Function(l) l.LayerName = name)
     End Function
 
     ' Longitude and latitude of the point dx, dy pixels right of and below the centre of view 3.
     Private Shared Function LonLat(ByVal v As MivolorViewer, ByVal dx As Double, ByVal dy As Double) As Double()
-        Dim map As Map = FindAll(Of Map)(Frame3(v)).Single()
+        Dim map As Map = MapOf(v, 3)
         Dim res As Double = (map.Extent.Right - map.Extent.Left) / map.Width, r As Double = 6378137
         Dim x As Double = map.WorldPoint.X + dx * res, y As Double = map.WorldPoint.Y - dy * res
         Return {x / r * 180 / Math.PI, (2 * Math.Atan(Math.Exp(y / r)) - Math.PI / 2) * 180 / Math.PI}
@@ -66,39 +54,9 @@ Public Class HostApiLayerTests
         Return path
     End Function
 
-    ' Opens a viewer on WGS 84 link coordinates and the single layout, runs the test and then puts
-    ' every stored setting back as it was.
-    Private Shared Sub WithViewer(ByVal test As Action(Of MivolorViewer))
-        Const path As String = "Software\Fentafen\Mivolor 2.0"
-        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(path)
-        Dim saved As Dictionary(Of String, Object) = key.GetValueNames().ToDictionary(Function(n) n, Function(n) key.GetValue(n))
-        key.SetValue("LinkEPSG", "4326")
-        key.SetValue("LinkEPSGParams", "+proj=longlat +ellps=WGS84 +datum=WGS84 +no_defs")
-        key.SetValue("LayoutType", "Mono")
-        key.Close()
-        Try
-            Using f As New Form With {.Width = 1000, .Height = 700}
-                Dim v As New MivolorViewer With {.Dock = DockStyle.Fill}
-                f.Controls.Add(v)
-                f.Show()
-                Application.DoEvents()
-                test(v)
-            End Using
-        Finally
-            key = Registry.CurrentUser.CreateSubKey(path)
-            For Each n As String In key.GetValueNames().Except(saved.Keys).ToList()
-                key.DeleteValue(n)
-            Next
-            For Each p As KeyValuePair(Of String, Object) In saved
-                key.SetValue(p.Key, p.Value)
-            Next
-            key.Close()
-        End Try
-    End Sub
-
     <Fact>
     Public Sub LayersAreAddedFoundAndRemovedPerViewAndTheHostHearsOfIt()
-        WithViewer(
+        WithViewer(Wgs84Mono,
             Sub(v)
                 Dim events As New List(Of String)
                 AddHandler v.PreAddLayer, Sub(n, i) events.Add("pre " & n & i)
@@ -127,7 +85,7 @@ Public Class HostApiLayerTests
 
     <Fact>
     Public Sub FeaturesInLinkCoordinatesAreDrawnWhereTheyLieAndCounted()
-        WithViewer(
+        WithViewer(Wgs84Mono,
             Sub(v)
                 v.AddVectorLayer("F", 3, True, False, False)
                 v.AddSimpleSymbolInFeatureStyle("Square", 255, 0, 0, 255, 12, 12, 0, 0, 0, 100)
@@ -151,7 +109,7 @@ Public Class HostApiLayerTests
                 v.AddVectorWKT("F", 3, True, String.Format(Globalization.CultureInfo.InvariantCulture, "POINT({0} {1})", w(0), w(1)), False)
                 Assert.Equal(9, v.GetFeatureCount("F", 3))
 
-                Dim img As Bitmap = CType(Frame3(v).GetImage(), Bitmap)
+                Dim img As Bitmap = CType(Frame(v, 3).GetImage(), Bitmap)
                 Assert.Equal({Color.Red, Color.Red, Color.Red, Color.Red, Color.Lime, Color.Lime, Color.Blue}.Select(Function(x) x.ToArgb()),
                              {Pixel(img, 0, 0), Pixel(img, 60, 0), Pixel(img, -150, 0), Pixel(img, 150, 0), Pixel(img, 0, -60), Pixel(img, 0, -120), Pixel(img, -60, 90)})
                 Assert.NotEqual(Color.Blue.ToArgb(), Pixel(img, 0, 90))
@@ -164,7 +122,7 @@ Public Class HostApiLayerTests
 
     <Fact>
     Public Sub FeatureStyleDrawsLaterFeaturesAndUnknownNamesFallBack()
-        WithViewer(
+        WithViewer(Wgs84Mono,
             Sub(v)
                 v.AddVectorLayer("S", 3, True, False, False)
                 v.AddPenInFeatureStyle(0, 0, 255, 255, "bogus", 0, "bogus", "bogus", "bogus", "bogus", 6)
@@ -174,12 +132,12 @@ Public Class HostApiLayerTests
                 Vertexes(v, -100, 20, 100, 20, 100, 120, -100, 120)
                 v.AddExteriorRingFromVertexes(3)
                 v.EndPolygon("S", 3, True, False)
-                Dim empty As Bitmap = CType(Frame3(v).GetImage(), Bitmap)
+                Dim empty As Bitmap = CType(Frame(v, 3).GetImage(), Bitmap)
                 v.AddBitmapSymbolInFeatureStyle(RedPicture(), 0, 0, 0, 100, 200)
                 Vertexes(v, 150, 0)
                 v.AddPointsFromVertexes("S", 3, True, False)
 
-                Dim img As Bitmap = CType(Frame3(v).GetImage(), Bitmap)
+                Dim img As Bitmap = CType(Frame(v, 3).GetImage(), Bitmap)
                 ' A solid blue line, a red cross hatch on a see-through back, an invisible symbol.
                 Assert.All({-90, -30, 30, 90}, Sub(x) Assert.Equal(Color.Blue.ToArgb(), Pixel(img, x, -50)))
                 Assert.InRange(Count(img, 0, 70, 20, Color.Red), 100, 1200)
@@ -189,7 +147,7 @@ Public Class HostApiLayerTests
 
     <Fact>
     Public Sub LayerStyleSetsWhatTheLayerIsDrawnWith()
-        WithViewer(
+        WithViewer(Wgs84Mono,
             Sub(v)
                 Dim red As String = RedPicture()
                 v.AddVectorLayer("L", 0, True, False, False)
@@ -216,7 +174,7 @@ Public Class HostApiLayerTests
                 Vertexes(v, -100, 60, 100, 60, 100, 160, -100, 160)
                 v.AddExteriorRingFromVertexes(3)
                 v.EndPolygon("L", 3, True, True)
-                Dim img As Bitmap = CType(Frame3(v).GetImage(), Bitmap)
+                Dim img As Bitmap = CType(Frame(v, 3).GetImage(), Bitmap)
                 Assert.Equal({Color.Lime, Color.Red, Color.Red, Color.Blue}.Select(Function(x) x.ToArgb()),
                              {Pixel(img, 0, 0), Pixel(img, 48, 0), Pixel(img, 0, 110), Pixel(img, 0, 60)})
                 Assert.NotEqual(Color.Lime.ToArgb(), Pixel(img, 0, -30))

@@ -6,52 +6,6 @@ Imports Xunit
 ' saving, buttons, product name and cache files.
 Public Class HostApiStateTests
 
-    Private Shared ReadOnly Wgs84Link As String() = {"LinkEPSG=4326", "LinkEPSGName=WGS 84", "LinkEPSGParams=+proj=longlat +ellps=WGS84 +datum=WGS84 +no_defs"}
-    Private Shared ReadOnly MercatorLink As String() = {"LinkEPSG=3785", "LinkEPSGName=Mercator", "LinkEPSGParams=+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs"}
-
-    Private Shared Function FindAll(Of T As Control)(ByVal parent As Control) As List(Of T)
-        Dim found As New List(Of T)
-        For Each c As Control In parent.Controls
-            If TypeOf c Is T Then found.Add(DirectCast(c, T))
-            found.AddRange(FindAll(Of T)(c))
-        Next
-        Return found
-    End Function
-
-    Private Shared Function MapOf(ByVal v As MivolorViewer, ByVal view As Integer) As Mivolor.Controls.Map
-        Return FindAll(Of Mivolor.Controls.Map)(FindAll(Of ViewFrame)(v).Single(Function(f) f.ViewIndex = view)).Single()
-    End Function
-
-    ' Stores the given Name=value settings, opens a viewer on them, runs the test and then puts
-    ' every stored setting back as it was. (Mono drops an open key when the program closes its own
-    ' handle on the same key, so the key is opened afresh each time.)
-    Private Shared Sub WithViewer(ByVal stored As String(), ByVal test As Action(Of MivolorViewer))
-        Const path As String = "Software\Fentafen\Mivolor 2.0"
-        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(path)
-        Dim saved As Dictionary(Of String, Object) = key.GetValueNames().ToDictionary(Function(n) n, Function(n) key.GetValue(n))
-        For Each s As String In stored
-            key.SetValue(s.Substring(0, s.IndexOf("="c)), s.Substring(s.IndexOf("="c) + 1))
-        Next
-        key.Close()
-        Try
-            Using f As New Form With {.Width = 1000, .Height = 700}
-                Dim v As New MivolorViewer With {.Dock = DockStyle.Fill}
-                f.Controls.Add(v)
-                f.Show()
-                test(v)
-            End Using
-        Finally
-            key = Registry.CurrentUser.CreateSubKey(path)
-            For Each n As String In key.GetValueNames().Except(saved.Keys).ToList()
-                key.DeleteValue(n)
-            Next
-            For Each p As KeyValuePair(Of String, Object) In saved
-                key.SetValue(p.Key, p.Value)
-            Next
-            key.Close()
-        End Try
-    End Sub
-
     <Fact>
     Public Sub InitializeGoesOnlineToThePointAndLoadSettingsStringAppliesLikeTheDialog()
         WithViewer(Wgs84Link.Concat({"LayoutType=Mono", "CenterMapAtView=False", "ColumnArea=<None>"}).ToArray(),
@@ -115,22 +69,15 @@ Public Class HostApiStateTests
                 v.AddTableInfo("Roads,Length,Area")
                 v.AddTableInfo("Parcels,Owner")
                 Dim listed As String() = Nothing
-                Dim t As New Timer With {.Interval = 100}
-                AddHandler t.Tick, Sub()
-                                       Dim dialog As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = "OptionsForm")
-                                       If dialog Is Nothing Then Return
-                                       t.Stop()
-                                       Dim combos As List(Of ComboBox) = FindAll(Of ComboBox)(dialog)
-                                       Dim table As ComboBox = combos.Single(Function(c) c.Name = "cmbTable")
-                                       table.SelectedItem = "Roads"
-                                       Dim area As ComboBox = combos.Single(Function(c) c.Name = "cmbFieldArea")
-                                       listed = table.Items.Cast(Of String)().Concat(area.Items.Cast(Of String)()).ToArray()
-                                       area.SelectedItem = "Area"
-                                       FindAll(Of Button)(dialog).Single(Function(b) b.Name = "cmdOK").PerformClick()
-                                   End Sub
-                t.Start()
-                Dim settings As ToolStripDropDownButton = DirectCast(FindAll(Of ToolStrip)(v).Single(Function(x) x.Name = "toolStrip1").Items("SettingsMenu"), ToolStripDropDownButton)
-                settings.DropDownItems("SettingsStripMenuItem").PerformClick()
+                WhenShown(Function(x) x.GetType().Name = "OptionsForm", Sub(dialog)
+                    Dim table As ComboBox = Find(Of ComboBox)(dialog, "cmbTable")
+                    table.SelectedItem = "Roads"
+                    Dim area As ComboBox = Find(Of ComboBox)(dialog, "cmbFieldArea")
+                    listed = table.Items.Cast(Of String)().Concat(area.Items.Cast(Of String)()).ToArray()
+                    area.SelectedItem = "Area"
+                    Find(Of Button)(dialog, "cmdOK").PerformClick()
+                End Sub)
+                Item(v, "SettingsStripMenuItem").PerformClick()
 
                 Assert.Equal({"<None>", "Roads", "Parcels", "<None>", "Length", "Area"}, listed)
                 Assert.Equal({"Table Roads", "Area Area"}, events)
@@ -144,11 +91,10 @@ Public Class HostApiStateTests
     Public Sub ButtonVisibilityProductNameAndCacheFilesReachTheUser()
         WithViewer({},
             Sub(v)
-                Dim bar As ToolStrip = FindAll(Of ToolStrip)(v).Single(Function(x) x.Name = "toolStrip1")
-                Dim about As ToolStripItem = DirectCast(bar.Items("HelpMenu"), ToolStripDropDownButton).DropDownItems("AboutToolStripMenuItem")
+                Dim about As ToolStripItem = Item(v, "AboutToolStripMenuItem")
                 v.SetButtonVisibility(7, False)
                 v.SetButtonVisibility(21, False)
-                Assert.False(bar.Items("ZoomInStripButton").Available)
+                Assert.False(Item(v, "ZoomInStripButton").Available)
                 Assert.False(about.Available)
                 v.SetButtonVisibility(21, True)
                 Assert.True(about.Available)

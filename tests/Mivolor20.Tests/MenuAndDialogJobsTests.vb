@@ -12,42 +12,10 @@ Imports Xunit
 ' only where a printer is installed (CUPS with its PDF printer will do).
 Public Class MenuAndDialogJobsTests
 
-    Private Const Key As String = "Software\Fentafen\Mivolor 2.0"
     Private Const Hidden As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
-
-    Private Shared Function FindAll(Of T As Control)(ByVal parent As Control) As List(Of T)
-        Dim found As New List(Of T)
-        For Each c As Control In parent.Controls
-            If TypeOf c Is T Then found.Add(DirectCast(c, T))
-            found.AddRange(FindAll(Of T)(c))
-        Next
-        Return found
-    End Function
-
-    Private Shared Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
-        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
-    End Function
-
-    Private Shared Function Frame(ByVal v As MivolorViewer, ByVal view As Integer) As ViewFrame
-        Return FindAll(Of ViewFrame)(v).Single(Function(f) f.ViewIndex = view)
-    End Function
-
-    ' A toolbar button or menu item of the viewer, by name.
-    Private Shared Function Item(ByVal v As MivolorViewer, ByVal name As String) As ToolStripItem
-        Dim items As List(Of ToolStripItem) = FindAll(Of ToolStrip)(v).Single(Function(x) x.Name = "toolStrip1").Items.Cast(Of ToolStripItem)().ToList()
-        For i As Integer = 0 To Integer.MaxValue
-            If items(i).Name = name Then Return items(i)
-            If TypeOf items(i) Is ToolStripDropDownItem Then items.AddRange(DirectCast(items(i), ToolStripDropDownItem).DropDownItems.Cast(Of ToolStripItem)())
-        Next
-        Return Nothing
-    End Function
 
     Private Shared Function Doc(ByVal v As MivolorViewer) As MivolorPrintDocument
         Return DirectCast(GetType(MivolorViewer).GetProperty("MivolorPrintDocument1", Hidden).GetValue(v), MivolorPrintDocument)
-    End Function
-
-    Private Shared Function Stored(ByVal name As String) As String
-        Return CStr(Registry.CurrentUser.OpenSubKey(Key).GetValue(name))
     End Function
 
     ' The error a path row of the settings dialog shows beside its text box.
@@ -55,18 +23,6 @@ Public Class MenuAndDialogJobsTests
         Dim ep As ErrorProvider = DirectCast(GetType(MultiFileBrowserControlItem).GetProperty("epInputError", Hidden).GetValue(row), ErrorProvider)
         Return ep.GetError(Find(Of TextBox)(row, "txtSelectedPath"))
     End Function
-
-    ' Answers the next form that fits as soon as it is shown.
-    Private Shared Sub WhenShown(ByVal fits As Func(Of Form, Boolean), ByVal answer As Action(Of Form))
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Visible AndAlso fits(f))
-                               If d Is Nothing Then Return
-                               t.Dispose()
-                               answer(d)
-                           End Sub
-        t.Start()
-    End Sub
 
     ' Opens Settings > Open settings dialog..., lets change work on it and presses button.
     Private Shared Sub InSettings(ByVal v As MivolorViewer, ByVal change As Action(Of Form), ByVal button As String)
@@ -85,33 +41,9 @@ Public Class MenuAndDialogJobsTests
                                                                         End Sub)
     End Sub
 
-    ' Stores the given Name=value settings, opens a viewer on them, runs the test and then puts the
-    ' stored settings back as they were.
+    ' WithViewer on the settings these tests start from, with the given ones on top.
     Private Shared Sub WithViewer(ByVal settings As String(), ByVal test As Action(Of MivolorViewer))
-        Dim k As RegistryKey = Registry.CurrentUser.CreateSubKey(Key)
-        Dim saved As Dictionary(Of String, Object) = k.GetValueNames().ToDictionary(Function(n) n, Function(n) k.GetValue(n))
-        For Each s As String In {"Language=en", "LayoutType=Mono", "UserToken=", "MapDataMode=0", "LogLevel=None"}.Concat(settings)
-            k.SetValue(s.Substring(0, s.IndexOf("="c)), s.Substring(s.IndexOf("="c) + 1))
-        Next
-        k.Close()
-        Try
-            Using f As New Form With {.Width = 1000, .Height = 700}
-                Dim v As New MivolorViewer With {.Dock = DockStyle.Fill}
-                f.Controls.Add(v)
-                f.Show()
-                Application.DoEvents()
-                test(v)
-            End Using
-        Finally
-            k = Registry.CurrentUser.CreateSubKey(Key)
-            For Each n As String In k.GetValueNames().Except(saved.Keys).ToList()
-                k.DeleteValue(n)
-            Next
-            For Each p As KeyValuePair(Of String, Object) In saved
-                k.SetValue(p.Key, p.Value)
-            Next
-            k.Close()
-        End Try
+        ViewerTestSupport.WithViewer({"Language=en", "LayoutType=Mono", "UserToken=", "MapDataMode=0", "LogLevel=None"}.Concat(settings), test)
     End Sub
 
     '' File menu: print, print preview, page setup
@@ -184,8 +116,7 @@ Public Class MenuAndDialogJobsTests
 
     <Fact>
     Public Sub SettingsOkAppliesTheDialogToTheRunningViewerAndSavesIt()
-        ToolbarJobsTests.WithShippedEpsg(Sub() WithViewer({"DistanceUnits=Meters", "TileOverlays=", "Table=<None>", "ColumnArea=<None>", "Year1=", "PrintDisplayProperties=False",
-                    "LinkEPSG=3785", "LinkEPSGName=Mercator", "LinkEPSGParams=+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs"},
+        WithShippedEpsg(Sub() WithViewer({"DistanceUnits=Meters", "TileOverlays=", "Table=<None>", "ColumnArea=<None>", "Year1=", "PrintDisplayProperties=False"}.Concat(MercatorLink).ToArray(),
             Sub(v)
                 Dim heard As New List(Of String)
                 AddHandler v.TableForSavingChanged, Sub(t) heard.Add(t)

@@ -1,31 +1,13 @@
-Imports Microsoft.Win32
 Imports Mivolor20
 Imports Xunit
 
 Public Class MivolorViewerTests
 
-    Private Shared Function FindAll(Of T As Control)(ByVal parent As Control) As List(Of T)
-        Dim found As New List(Of T)
-        For Each c As Control In parent.Controls
-            If TypeOf c Is T Then found.Add(DirectCast(c, T))
-            found.AddRange(FindAll(Of T)(c))
-        Next
-        Return found
-    End Function
-
     <Fact>
     Public Sub ViewerOpensWithTheStoredLayoutToolbarAndMenus()
         ' No stored layout: the default, Mono, shows view 3 alone.
-        Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\Fentafen\Mivolor 2.0")
-        Dim stored As Object = key.GetValue("LayoutType")
-        key.DeleteValue("LayoutType", False)
-        Try
-            Using f As New Form With {.Width = 1000, .Height = 700}
-                Dim v As New MivolorViewer With {.Dock = DockStyle.Fill}
-                f.Controls.Add(v)
-                f.Show()
-                Application.DoEvents()
-
+        WithViewer({"LayoutType"},
+            Sub(v)
                 Dim frames As List(Of ViewFrame) = FindAll(Of ViewFrame)(v)
                 Assert.Equal({1, 2, 3, 4, 5}, frames.Select(Function(x) x.ViewIndex).OrderBy(Function(i) i))
                 Assert.Equal({3}, frames.Where(Function(x) x.Visible).Select(Function(x) x.ViewIndex))
@@ -42,11 +24,7 @@ Public Class MivolorViewerTests
                 Dim layouts As ToolStripMenuItem = DirectCast(settings.DropDownItems("LayoutToolStripMenuItem"), ToolStripMenuItem)
                 Assert.True(DirectCast(layouts.DropDownItems("SingleToolStripMenuItem"), ToolStripMenuItem).Checked)
                 Assert.Equal("Single view", layouts.DropDownItems("SingleToolStripMenuItem").Text)
-            End Using
-        Finally
-            If stored IsNot Nothing Then key.SetValue("LayoutType", stored)
-            key.Close()
-        End Try
+            End Sub)
     End Sub
 
 End Class

@@ -14,10 +14,9 @@ Imports Xunit
 Public Class SettingsLicenceProxyLogTests
     Implements IDisposable
 
-    Private Const SettingsKey As String = "Software\Fentafen\Mivolor 2.0"
     Private Const InternetKey As String = "Software\Microsoft\Windows\CurrentVersion\Internet Settings"
     Private Shared ReadOnly Asm As Assembly = GetType(MivolorViewer).Assembly
-    Private ReadOnly _saved As Dictionary(Of String, Object) = Snapshot(SettingsKey)
+    Private ReadOnly _saved As Dictionary(Of String, Object) = Snapshot(Key)
     Private ReadOnly _root As String = Path.Combine(Path.GetTempPath(), "i9-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly _lib As String = Path.Combine(_root, "lib")
 
@@ -31,38 +30,12 @@ Public Class SettingsLicenceProxyLogTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Restore(SettingsKey, _saved)
+        Restore(Key, _saved)
         Directory.Delete(_root, True)
-    End Sub
-
-    Private Shared Function Snapshot(ByVal keyPath As String) As Dictionary(Of String, Object)
-        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(keyPath)
-            Return key.GetValueNames().ToDictionary(Function(n) n, Function(n) key.GetValue(n))
-        End Using
-    End Function
-
-    Private Shared Sub Restore(ByVal keyPath As String, ByVal saved As Dictionary(Of String, Object))
-        Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(keyPath)
-            For Each name As String In key.GetValueNames().Where(Function(n) Not saved.ContainsKey(n))
-                key.DeleteValue(name)
-            Next
-            For Each pair In saved
-                key.SetValue(pair.Key, pair.Value)
-            Next
-        End Using
     End Sub
 
     Private Shared Function NewOptions() As Object
         Return Activator.CreateInstance(Asm.GetType("Mivolor20.Options"))
-    End Function
-
-    Private Shared Function FindAll(Of T As Control)(ByVal parent As Control) As List(Of T)
-        Dim found As New List(Of T)
-        For Each c As Control In parent.Controls
-            If TypeOf c Is T Then found.Add(DirectCast(c, T))
-            found.AddRange(FindAll(Of T)(c))
-        Next
-        Return found
     End Function
 
     ''' <summary>Answers each new dialog of the given type, as a user would, once it is shown.</summary>
@@ -199,7 +172,7 @@ Public Class SettingsLicenceProxyLogTests
                 key.SetValue("ProxyEnable", 1)
                 key.SetValue("ProxyServer", "http=proxy.example:3128")
             End Using
-            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(SettingsKey)
+            Using key As RegistryKey = Registry.CurrentUser.CreateSubKey(ViewerTestSupport.Key)
                 key.SetValue("ProxyUser", "sam")
                 key.SetValue("ProxyPassword", "pw0")
             End Using

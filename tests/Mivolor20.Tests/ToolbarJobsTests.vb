@@ -8,40 +8,12 @@ Imports Xunit
 ' map mouse handlers and dialogs as a user drives them.
 Public Class ToolbarJobsTests
 
-    Private Const Key As String = "Software\Fentafen\Mivolor 2.0"
     Private Const Ft As Double = 3.2808399
     Private Shared ReadOnly Measuring As String() = {"LayoutType=Dual", "DualViewFrame1Mode=ORTHO", "DualViewFrame1Zoom=18", "DualViewFrame3Mode=NORTH", "DualViewFrame3Zoom=18",
         "DistanceUnits=Feet", "LocationProj=Other", "Table=Parcels", "ColumnDistance=Len", "ColumnArea=Surface", "ColumnBearing=Azimuth", "ColumnHeight=H", "ColumnElevation=Z", "ColumnX=East", "ColumnY=North"}
-    Private Shared ReadOnly Wgs84Link As String() = {"LinkEPSG=4326", "LinkEPSGName=WGS 84", "LinkEPSGParams=+proj=longlat +ellps=WGS84 +datum=WGS84 +no_defs"}
-
-    Private Shared Function FindAll(Of T As Control)(ByVal parent As Control) As List(Of T)
-        Dim found As New List(Of T)
-        For Each c As Control In parent.Controls
-            If TypeOf c Is T Then found.Add(DirectCast(c, T))
-            found.AddRange(FindAll(Of T)(c))
-        Next
-        Return found
-    End Function
-
-    Private Shared Function Frame(ByVal v As MivolorViewer, ByVal view As Integer) As ViewFrame
-        Return FindAll(Of ViewFrame)(v).Single(Function(f) f.ViewIndex = view)
-    End Function
-
-    Private Shared Function MapOf(ByVal v As MivolorViewer, ByVal view As Integer) As Map
-        Return FindAll(Of Map)(Frame(v, view)).Single()
-    End Function
 
     Private Shared Function Status(ByVal v As MivolorViewer, ByVal view As Integer) As String
         Return FindAll(Of StatusStrip)(Frame(v, view)).Single().Items("toolStripStatusMeasure").Text
-    End Function
-
-    Private Shared Function Items(ByVal c As ToolStripItemCollection) As IEnumerable(Of ToolStripItem)
-        Return c.Cast(Of ToolStripItem)().SelectMany(Function(i) {i}.Concat(If(TypeOf i Is ToolStripDropDownItem, Items(DirectCast(i, ToolStripDropDownItem).DropDownItems), {})))
-    End Function
-
-    ' A toolbar button or menu item of the viewer by name.
-    Private Shared Function Item(ByVal v As MivolorViewer, ByVal name As String) As ToolStripItem
-        Return Items(FindAll(Of ToolStrip)(v).Single(Function(x) x.Name = "toolStrip1").Items).Single(Function(i) i.Name = name)
     End Function
 
     ' Clicks a toolbar button through the toolbar's own mouse handlers (under Mono PerformClick
@@ -54,14 +26,6 @@ Public Class ToolbarJobsTests
         Next
     End Sub
 
-    Private Shared Function Ctl(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
-        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
-    End Function
-
-    Private Shared Function Stored(ByVal name As String) As String
-        Return CStr(Registry.CurrentUser.OpenSubKey(Key).GetValue(name))
-    End Function
-
     ' Clicks at pixel (x, y) of a map, twice for a double click, through the map's own mouse handlers.
     Private Shared Sub ClickMap(ByVal m As Map, ByVal x As Integer, ByVal y As Integer, Optional ByVal twice As Boolean = False)
         Dim e As New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)
@@ -71,63 +35,9 @@ Public Class ToolbarJobsTests
         Next
     End Sub
 
-    ' Answers the next dialog whose Name or Text is name as soon as it is shown.
-    Private Shared Sub WhenShown(ByVal name As String, ByVal answer As Action(Of Form))
-        Dim t As New Timer With {.Interval = 50}
-        AddHandler t.Tick, Sub()
-                               Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) (f.Name = name OrElse f.Text = name) AndAlso f.Visible)
-                               If d Is Nothing Then Return
-                               t.Dispose()
-                               answer(d)
-                           End Sub
-        t.Start()
-    End Sub
-
-    Private Shared Function OpenViewer() As MivolorViewer
-        Dim f As New Form With {.Width = 1000, .Height = 700}
-        Dim v As New MivolorViewer With {.Dock = DockStyle.Fill}
-        f.Controls.Add(v)
-        f.Show()
-        Application.DoEvents()
-        Return v
-    End Function
-
-    ' Points HKLM Path at the shipped epsg file's folder for the test, then puts it back.
-    Friend Shared Sub WithShippedEpsg(ByVal test As Action)
-        Dim k As RegistryKey = Registry.LocalMachine.CreateSubKey(Key)
-        Dim saved As Object = k.GetValue("Path")
-        k.SetValue("Path", IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../003_Mivolor20/src")))
-        Try
-            test()
-        Finally
-            If saved Is Nothing Then k.DeleteValue("Path") Else k.SetValue("Path", saved)
-            k.Close()
-        End Try
-    End Sub
-
-    ' Stores the given Name=value settings, opens a viewer on them, runs the test and then puts the
-    ' stored settings back as they were.
+    ' WithViewer on the given settings with the ones these tests start from on top.
     Private Shared Sub WithViewer(ByVal settings As String(), ByVal test As Action(Of MivolorViewer))
-        Dim k As RegistryKey = Registry.CurrentUser.CreateSubKey(Key)
-        Dim saved As Dictionary(Of String, Object) = k.GetValueNames().ToDictionary(Function(n) n, Function(n) k.GetValue(n))
-        For Each s As String In settings.Concat({"Language=en", "MapDataMode=FentafenMivolor", "LastX=1491681.1766", "LastY=6891041.7239"})
-            k.SetValue(s.Substring(0, s.IndexOf("="c)), s.Substring(s.IndexOf("="c) + 1))
-        Next
-        k.Close()
-        Try
-            Using f As Form = OpenViewer().FindForm()
-                test(DirectCast(f.Controls(0), MivolorViewer))
-            End Using
-        Finally
-            k = Registry.CurrentUser.CreateSubKey(Key)
-            For Each n As String In k.GetValueNames().Except(saved.Keys).ToList()
-                k.DeleteValue(n)
-            Next
-            For Each p As KeyValuePair(Of String, Object) In saved
-                k.SetValue(p.Key, p.Value)
-            Next
-            k.Close()
-        End Try
+        ViewerTestSupport.WithViewer(settings.Concat({"Language=en", "MapDataMode=FentafenMivolor", "LastX=1491681.1766", "LastY=6891041.7239"}), test)
     End Sub
 
     <Fact>
@@ -179,17 +89,17 @@ Public Class ToolbarJobsTests
                 AddHandler v.SelectedPointChanged, Sub(x, y) selected = {x, y}
                 WhenShown("CoordinateForm", Sub(c)
                     WhenShown("ProjectionForm", Sub(p)
-                        Ctl(Of ComboBox)(p, "cmbMode").SelectedIndex = 0
-                        listed = Ctl(Of ListView)(p, "lvwProjections").Items.Count
-                        Ctl(Of ListView)(p, "lvwProjections").Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "4326").Selected = True
-                        Ctl(Of Button)(p, "btnOK").PerformClick()
+                        Find(Of ComboBox)(p, "cmbMode").SelectedIndex = 0
+                        listed = Find(Of ListView)(p, "lvwProjections").Items.Count
+                        Find(Of ListView)(p, "lvwProjections").Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = "4326").Selected = True
+                        Find(Of Button)(p, "btnOK").PerformClick()
                     End Sub)
-                    Ctl(Of Button)(c, "btnSelectProj").PerformClick()
-                    Ctl(Of TextBox)(c, "txtLon").Text = "13.4 E"
-                    refused = CType(c.GetType().GetProperty("errorProvider1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(c), ErrorProvider).GetError(Ctl(Of TextBox)(c, "txtLon")) & Ctl(Of Button)(c, "btnOK").Enabled
-                    Ctl(Of TextBox)(c, "txtLon").Text = "13.4"
-                    Ctl(Of TextBox)(c, "txtLat").Text = "52.5"
-                    Ctl(Of Button)(c, "btnOK").PerformClick()
+                    Find(Of Button)(c, "btnSelectProj").PerformClick()
+                    Find(Of TextBox)(c, "txtLon").Text = "13.4 E"
+                    refused = CType(c.GetType().GetProperty("errorProvider1", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(c), ErrorProvider).GetError(Find(Of TextBox)(c, "txtLon")) & Find(Of Button)(c, "btnOK").Enabled
+                    Find(Of TextBox)(c, "txtLon").Text = "13.4"
+                    Find(Of TextBox)(c, "txtLat").Text = "52.5"
+                    Find(Of Button)(c, "btnOK").PerformClick()
                 End Sub)
                 Press(v, "XYStripButton")
                 Assert.Equal(IO.File.ReadLines(IO.Path.Combine(Registry.LocalMachine.OpenSubKey(Key).GetValue("Path"), "epsg")).Count(Function(l) l.StartsWith("<")), listed)
@@ -210,14 +120,14 @@ Public Class ToolbarJobsTests
             Sub(v)
                 Dim shown As New List(Of String)
                 WhenShown("CoordinateForm", Sub(c)
-                                                shown.Add(Ctl(Of TextBox)(c, "txtLon").Text)
-                                                Ctl(Of TextBox)(c, "txtLon").Text = "99"
-                                                Ctl(Of Button)(c, "btnCancel").PerformClick()
+                                                shown.Add(Find(Of TextBox)(c, "txtLon").Text)
+                                                Find(Of TextBox)(c, "txtLon").Text = "99"
+                                                Find(Of Button)(c, "btnCancel").PerformClick()
                                             End Sub)
                 Press(v, "XYStripButton")
                 WhenShown("CoordinateForm", Sub(c)
-                                                shown.Add(Ctl(Of TextBox)(c, "txtLon").Text)
-                                                Ctl(Of Button)(c, "btnCancel").PerformClick()
+                                                shown.Add(Find(Of TextBox)(c, "txtLon").Text)
+                                                Find(Of Button)(c, "btnCancel").PerformClick()
                                             End Sub)
                 Press(v, "XYStripButton")
                 Assert.Equal({"1491681.1766", "1491681.1766"}, shown)

@@ -128,17 +128,19 @@ namespace Mivolor.Controls.Formatters
                 case Nts.Polygon p:
                     return Poly(p);
                 case Nts.MultiPoint mp:
-                    return new MultiPoint(mp.Geometries.Select(x => (Point)Convert(x)).ToList());
+                    return new MultiPoint(Parts<Point>(mp));
                 case Nts.MultiLineString ml:
-                    return new MultiLineString(ml.Geometries.Select(x => new LineString(Points((Nts.LineString)x))).ToList());
+                    return new MultiLineString(Parts<LineString>(ml));
                 case Nts.MultiPolygon mpg:
-                    return new MultiPolygon(mpg.Geometries.Select(x => Poly((Nts.Polygon)x)).ToList());
+                    return new MultiPolygon(Parts<Polygon>(mpg));
                 case Nts.GeometryCollection gc:
-                    return new GeometryCollection(gc.Geometries.Select(Convert).ToList());
+                    return new GeometryCollection(Parts<Geometry>(gc));
                 default:
                     throw new NotSupportedException(g.GeometryType);
             }
         }
+
+        private static List<T> Parts<T>(Nts.GeometryCollection c) where T : Geometry => c.Geometries.Select(x => (T)Convert(x)).ToList();
 
         private static List<Point> Points(Nts.LineString l) => l.Coordinates.Select(c => new Point(c.X, c.Y)).ToList();
 

@@ -161,7 +161,6 @@ namespace Mivolor.Controls
         }
 
         internal bool IsMeasurementLayer { get; }
-        internal IReadOnlyList<Feature> Features => _features;
 
         // The layer's style, used for what a feature does not style itself.
         public List<Brush> Brushes { get; set; } = new List<Brush> { new SolidBrush(Color.FromArgb(80, Color.Yellow)) };

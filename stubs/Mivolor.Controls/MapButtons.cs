@@ -49,7 +49,7 @@ namespace Mivolor.Controls
         protected virtual int MinimumPoints => 2;
 
         /// <summary>Drops the half-built measurement.</summary>
-        public virtual void InvalidateCurrentOperation()
+        public void InvalidateCurrentOperation()
         {
             Clicks.Clear();
             Map.Invalidate();

@@ -19,7 +19,6 @@ namespace Mivolor.Controls
         public enum DefType
         {
             Epsg,
-            Proj4,
             Wkt,
         }
 
@@ -39,22 +38,17 @@ namespace Mivolor.Controls
 
         public ProjectionOsr(DefType defType, string definition)
         {
-            switch (defType)
+            if (defType == DefType.Epsg)
             {
-                case DefType.Epsg:
-                    int code = int.Parse(definition.Trim().Replace("EPSG:", ""), CultureInfo.InvariantCulture);
-                    Name = "EPSG:" + code;
-                    Info = new ProjectionInfo(EpsgDefinition(code));
-                    break;
-                case DefType.Proj4:
-                    Name = definition;
-                    Info = new ProjectionInfo(definition);
-                    break;
-                default:
-                    var system = (CoordinateSystem)CoordinateSystemWktReader.Parse(definition);
-                    Name = system.Name;
-                    Info = new ProjectionInfo(system);
-                    break;
+                int code = int.Parse(definition.Trim().Replace("EPSG:", ""), CultureInfo.InvariantCulture);
+                Name = "EPSG:" + code;
+                Info = new ProjectionInfo(EpsgDefinition(code));
+            }
+            else
+            {
+                var system = (CoordinateSystem)CoordinateSystemWktReader.Parse(definition);
+                Name = system.Name;
+                Info = new ProjectionInfo(system);
             }
         }
 

@@ -185,11 +185,9 @@ namespace Mivolor.Controls
         {
             Visible = visible;
             Color = color;
-            Symbol = symbol;
         }
 
         public bool Visible { get; }
         public Color Color { get; }
-        public CrossHairSymbol Symbol { get; }
     }
 }

@@ -107,7 +107,6 @@ namespace Mivolor.Controls
         public double Right { get; }
         public double Bottom { get; }
         public double Width => Right - Left;
-        public double Height => Top - Bottom;
     }
 
     public class MapSnapshot
@@ -223,11 +222,9 @@ namespace Mivolor.Controls
         {
             X = x;
             Y = y;
-            Map = map;
         }
 
         public double X { get; }
         public double Y { get; }
-        public Map Map { get; }
     }
 }

@@ -9,7 +9,6 @@ namespace BSDKW
 {
     public class AvailableData
     {
-        public string Source { get; internal set; }
         public string Layer { get; internal set; }
     }
 
@@ -21,8 +20,8 @@ namespace BSDKW
         private readonly List<string> _sources = new List<string>();
 
         // Where the stand-in's data is centred until a source says otherwise (Budapest).
-        public double DefaultLongitude { get; private set; } = 19.0402;
-        public double DefaultLatitude { get; private set; } = 47.4979;
+        public double DefaultLongitude { get; } = 19.0402;
+        public double DefaultLatitude { get; } = 47.4979;
 
         public IList<string> DataSources => _sources.AsReadOnly();
 
@@ -50,15 +49,7 @@ namespace BSDKW
             }
             else if (source.StartsWith(LibraryPrefix, StringComparison.OrdinalIgnoreCase))
             {
-                string folder = source.Substring(LibraryPrefix.Length);
-                if (!Directory.Exists(folder))
-                {
-                    return BLerror.BL_FILE_NOT_FOUND;
-                }
-                if (!BSDK.IsLibraryLicensed(folder))
-                {
-                    return BLerror.BL_LICENSE_REFUSED;
-                }
+                return Directory.Exists(source.Substring(LibraryPrefix.Length)) ? BLerror.BL_LICENSE_REFUSED : BLerror.BL_FILE_NOT_FOUND;
             }
             else
             {
@@ -79,9 +70,9 @@ namespace BSDKW
                 {
                     continue;
                 }
-                foreach (string source in _sources.Where(s => s.StartsWith(parts[0] + ":", StringComparison.OrdinalIgnoreCase)))
+                if (_sources.Any(s => s.StartsWith(parts[0] + ":", StringComparison.OrdinalIgnoreCase)))
                 {
-                    found.Add(new AvailableData { Source = source, Layer = parts[1].Trim() });
+                    found.Add(new AvailableData { Layer = parts[1].Trim() });
                 }
             }
             data = found.ToArray();

@@ -1,7 +1,6 @@
 // Stand-in for the imagery SDK BSDKW: the static API, its result codes and the licence verification.
 // Licence verification always refuses: no licence file is ever accepted, whatever it holds.
 using System;
-using System.Collections.Generic;
 using System.IO;
 
 namespace BSDKW
@@ -9,7 +8,6 @@ namespace BSDKW
     public enum BLerror
     {
         BL_OK = 0,
-        BL_ERROR = 1,
         BL_FILE_NOT_FOUND = 2,
         BL_LICENSE_REFUSED = 3,
         BL_INVALID_ARGUMENT = 4,
@@ -18,13 +16,11 @@ namespace BSDKW
     public enum DKAErrorCode
     {
         DKA_SUCCESS = 0,
-        DKA_FAILURE = 1,
     }
 
     [Flags]
     public enum DataSourceFlags
     {
-        None = 0,
         RegisteredUrl = 1,
     }
 
@@ -49,9 +45,6 @@ namespace BSDKW
         public enum BLAuthenticationScheme
         {
             Basic = 0,
-            Digest = 1,
-            Ntlm = 2,
-            Negotiate = 3,
         }
 
         public abstract string GetProxyServer();
@@ -60,14 +53,10 @@ namespace BSDKW
 
     public static class BSDK
     {
-        private static readonly List<string> AcceptedLicenses = new List<string>();
-
-        public static bool IsInitialized { get; private set; }
         public static BProxySettings ProxySettings { get; private set; }
 
         public static void Initialize(int a, int b, object c)
         {
-            IsInitialized = true;
         }
 
         public static void SetProxySettings(BProxySettings settings)
@@ -77,9 +66,7 @@ namespace BSDKW
 
         public static void Release()
         {
-            IsInitialized = false;
             ProxySettings = null;
-            ClearAllLicenses();
         }
 
         public static BDataLoader CreateNewDataLoader()
@@ -87,9 +74,9 @@ namespace BSDKW
             return new BDataLoader();
         }
 
+        // No licence is ever accepted (see AddLicenseFile), so there is none to clear.
         public static void ClearAllLicenses()
         {
-            AcceptedLicenses.Clear();
         }
 
         /// <summary>
@@ -105,11 +92,6 @@ namespace BSDKW
                 receiver.SetAttribute("result", new[] { (int)result });
             }
             return result;
-        }
-
-        internal static bool IsLibraryLicensed(string folder)
-        {
-            return AcceptedLicenses.Contains(Path.GetFullPath(folder));
         }
     }
 }

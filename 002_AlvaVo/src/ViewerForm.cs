@@ -32,8 +32,11 @@ namespace AlvaVo
                 _extentChanged[view] = true;
                 if (_viewer.IsViewMain(view)) { _mainViewCenterX = x; _mainViewCenterY = y; }
             };
+            // The viewer reports the stored permission while it is built, before this form listens,
+            // so the form starts from the viewer's layer-manager toggle.
+            _overlays = _viewer.Controls.Find("toolStrip1", true).OfType<ToolStrip>().Single().Items["LayerManagerStripButton"] is ToolStripButton { Checked: true };
             _viewer.OverlaysPermissionChanged += accept => _overlays = accept;
-            _viewer.LocationMeasured += (x, y, table, field) => _currentFieldName = field;
+            _viewer.LocationMeasured += (x, y, table, field) => Measured(x, table, field);
             _viewer.AreaMeasured += Measured;
             _viewer.BearingMeasured += Measured;
             _viewer.DistanceMeasured += Measured;

@@ -191,6 +191,9 @@ Partial Public Class MivolorViewer
                 .Document = MivolorPrintDocument1
                 .ShowDialog()
             End With
+            ' Mono's preview leaves its own controller on the document, so printing goes through the
+            ' standard one again.
+            MivolorPrintDocument1.PrintController = New Printing.StandardPrintController()
 
         Catch ex As Exception
             Logger.WriteEntry(String.Format("{0} : {1} {2}", "MivolorViewer.vb", "PrintPreviewToolStripMenuItem_Click", ex.ToString), "Error")

@@ -6,9 +6,10 @@ Partial Public Class MivolorViewer
 #Region "Private Methods & Subroutines"
     Private Sub ChangeLayout(ByVal l As Layout)
 
-        ' Splitter moves are not saved until this flag is set back at the end of this method.
-        ' Without it, the SplitterDistance values set below would be read back and stored again
-        ' while panels are still collapsing.
+        ' Splitter moves and zooms are not saved until this flag is set back at the end of this
+        ' method. Without it, the SplitterDistance values set below would be read back and stored
+        ' again while panels are still collapsing, and each ConfigureMap would store the zooms of
+        ' frames not configured yet.
         _allowSplitterMovedEvent = False
 
         '-------------------------
@@ -38,6 +39,7 @@ Partial Public Class MivolorViewer
                 _activeviewframes = New Mivolor20.ViewFrame() {ViewFrame3} ' swap out base windows
 
                 SplitContainer1.Panel1Collapsed = True
+                SplitContainer2.Panel1Collapsed = False
                 SplitContainer2.Panel2Collapsed = True
 
                 ' myViewIndexType and myViewIndexOrientation are reused for every frame. Each
@@ -50,6 +52,7 @@ Partial Public Class MivolorViewer
                 _activeviewframes = New Mivolor20.ViewFrame() {ViewFrame1, ViewFrame3} ' swap out base windows
 
                 SplitContainer1.Panel1Collapsed = False
+                SplitContainer2.Panel1Collapsed = False
                 SplitContainer2.Panel2Collapsed = True
                 SplitContainer3.Panel2Collapsed = True
 
@@ -97,6 +100,7 @@ Partial Public Class MivolorViewer
 
                 SplitContainer1.Panel1Collapsed = False
                 SplitContainer2.Panel1Collapsed = True
+                SplitContainer2.Panel2Collapsed = False
                 SplitContainer3.Panel1Collapsed = False
                 SplitContainer3.Panel2Collapsed = False
                 SplitContainer4.Panel1Collapsed = False
@@ -346,35 +350,37 @@ Partial Public Class MivolorViewer
 #Region "Event Triggers"
 
     ''' <summary>
-    ''' Stores the ortho zoom of every frame in the current layout, not just the sender's. It then
-    ''' saves and reports the sender's new zoom with its view index.
+    ''' Outside ChangeLayout, stores the ortho zoom of every frame in the current layout, not just
+    ''' the sender's, and saves them. It always reports the sender's new zoom with its view index.
     ''' </summary>
     Private Sub OnZoomChanged(ByVal sender As Object, ByVal e As ZoomEventArgs)
-        ' Only need to store extra info for ortho no need for anything else as oblique is fixed on just one base
-        Select Case UserSettings.Settings.LayoutType
-            Case Mivolor20.Layout.Mono
-                UserSettings.Settings.MonoViewFrame3Zoom = ViewFrame3.MapMain.OrthoZoom
-            Case Mivolor20.Layout.Dual
-                UserSettings.Settings.DualViewFrame1Zoom = ViewFrame1.MapMain.OrthoZoom
-                UserSettings.Settings.DualViewFrame3Zoom = ViewFrame3.MapMain.OrthoZoom
-            Case Mivolor20.Layout.Tri
-                UserSettings.Settings.TriViewFrame3Zoom = ViewFrame3.MapMain.OrthoZoom
-                UserSettings.Settings.TriViewFrame4Zoom = ViewFrame4.MapMain.OrthoZoom
-                UserSettings.Settings.TriViewFrame5Zoom = ViewFrame5.MapMain.OrthoZoom
-            Case Mivolor20.Layout.Tetra
-                UserSettings.Settings.TetraViewFrame1Zoom = ViewFrame1.MapMain.OrthoZoom
-                UserSettings.Settings.TetraViewFrame2Zoom = ViewFrame2.MapMain.OrthoZoom
-                UserSettings.Settings.TetraViewFrame4Zoom = ViewFrame4.MapMain.OrthoZoom
-                UserSettings.Settings.TetraViewFrame5Zoom = ViewFrame5.MapMain.OrthoZoom
-            Case Mivolor20.Layout.Penta
-                UserSettings.Settings.PentaViewFrame1Zoom = ViewFrame1.MapMain.OrthoZoom
-                UserSettings.Settings.PentaViewFrame2Zoom = ViewFrame2.MapMain.OrthoZoom
-                UserSettings.Settings.PentaViewFrame3Zoom = ViewFrame3.MapMain.OrthoZoom
-                UserSettings.Settings.PentaViewFrame4Zoom = ViewFrame4.MapMain.OrthoZoom
-                UserSettings.Settings.PentaViewFrame5Zoom = ViewFrame5.MapMain.OrthoZoom
-        End Select
+        If _allowSplitterMovedEvent Then
+            ' Only need to store extra info for ortho no need for anything else as oblique is fixed on just one base
+            Select Case UserSettings.Settings.LayoutType
+                Case Mivolor20.Layout.Mono
+                    UserSettings.Settings.MonoViewFrame3Zoom = ViewFrame3.MapMain.OrthoZoom
+                Case Mivolor20.Layout.Dual
+                    UserSettings.Settings.DualViewFrame1Zoom = ViewFrame1.MapMain.OrthoZoom
+                    UserSettings.Settings.DualViewFrame3Zoom = ViewFrame3.MapMain.OrthoZoom
+                Case Mivolor20.Layout.Tri
+                    UserSettings.Settings.TriViewFrame3Zoom = ViewFrame3.MapMain.OrthoZoom
+                    UserSettings.Settings.TriViewFrame4Zoom = ViewFrame4.MapMain.OrthoZoom
+                    UserSettings.Settings.TriViewFrame5Zoom = ViewFrame5.MapMain.OrthoZoom
+                Case Mivolor20.Layout.Tetra
+                    UserSettings.Settings.TetraViewFrame1Zoom = ViewFrame1.MapMain.OrthoZoom
+                    UserSettings.Settings.TetraViewFrame2Zoom = ViewFrame2.MapMain.OrthoZoom
+                    UserSettings.Settings.TetraViewFrame4Zoom = ViewFrame4.MapMain.OrthoZoom
+                    UserSettings.Settings.TetraViewFrame5Zoom = ViewFrame5.MapMain.OrthoZoom
+                Case Mivolor20.Layout.Penta
+                    UserSettings.Settings.PentaViewFrame1Zoom = ViewFrame1.MapMain.OrthoZoom
+                    UserSettings.Settings.PentaViewFrame2Zoom = ViewFrame2.MapMain.OrthoZoom
+                    UserSettings.Settings.PentaViewFrame3Zoom = ViewFrame3.MapMain.OrthoZoom
+                    UserSettings.Settings.PentaViewFrame4Zoom = ViewFrame4.MapMain.OrthoZoom
+                    UserSettings.Settings.PentaViewFrame5Zoom = ViewFrame5.MapMain.OrthoZoom
+            End Select
 
-        UserSettings.Settings.SaveZoomSettings()
+            UserSettings.Settings.SaveZoomSettings()
+        End If
 
         RaiseEvent ZoomChanged(e.Zoom, GetViewIndex(sender))
 

@@ -69,10 +69,12 @@ Class UserSettings
        ''' <remarks></remarks>
        Public Shared Function ViewAndOrientationToMode(ByVal view As ViewType, ByVal orientation As OrientationType) As String
            ' ORTHO with NORTH gives "NORTHORTHO". OBLIQUE with NORTH gives "NORTH". ORTHO with
-           ' UNOBLIQUED gives plain "UNOBLIQUED", with no suffix.
+           ' UNOBLIQUED gives plain "ORTHO".
            Dim mode As String = orientation.ToString().ToUpper()
            If view = ViewType.ORTHO AndAlso orientation <> OrientationType.UNOBLIQUED Then
                mode += "ORTHO"
+           ElseIf view = ViewType.ORTHO Then
+               mode = "ORTHO"
            End If
 
            Return mode

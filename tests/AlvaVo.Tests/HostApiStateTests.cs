@@ -17,7 +17,7 @@ namespace AlvaVo.Tests
         // The program's defaults of the settings changed here, for a registry that holds none of them.
         private static readonly string[] Defaults = { "LayoutType=Mono", "DualViewFrame1Mode=ORTHO", "DualViewFrame3Mode=NORTH",
             "LinkEPSG=3785", "LinkEPSGName=Mercator Spheric", "LinkEPSGParams=+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs",
-            "Table=<None>", "ColumnBearing=<None>", "ShowFootprint=True", "CenterViewAtMap=False" };
+            "Table=<None>", "ColumnBearing=<None>", "ColumnX=<None>", "ShowFootprint=True", "CenterViewAtMap=False", "Overlays=False" };
 
         private static IEnumerable<Control> All(Control parent) =>
             parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(All(c)));
@@ -93,6 +93,30 @@ namespace AlvaVo.Tests
                 Click(bearing);
                 Assert.Equal(90, Controller.GetLastMeasure(), 6);
                 Assert.Equal(new[] { "Roads", "Bear" }, new[] { Controller.GetCurrentTableName(), Controller.GetCurrentFieldName() });
+            });
+        }
+
+        [Fact]
+        public void ANewViewerFormStartsFromTheStoredLayerManagerPermission()
+        {
+            WithSettings(new[] { "Overlays=True" }, viewer =>
+            {
+                using (var form = new ViewerForm()) Assert.True(form.Overlays());
+            });
+        }
+
+        [Fact]
+        public void ALocationMeasureIsTheLastMeasureWithItsField()
+        {
+            WithSettings(new[] { "LayoutType=Mono", "Table=Roads", "ColumnX=East" }, viewer =>
+            {
+                double measured = 0;
+                viewer.LocationMeasured += (x, y, table, field) => measured = x;
+                Click(All(viewer).OfType<ToolStrip>().Single(t => t.Name == "toolStrip1").Items["LocationStripButton"]);
+                Click(All(All(viewer).OfType<ViewFrame>().Single(f => f.ViewIndex == 3)).Single(c => c.GetType().Name == "Map"), 100, 100);
+                Assert.NotEqual(0, measured);
+                Assert.Equal(measured, Controller.GetLastMeasure());
+                Assert.Equal("East", Controller.GetCurrentFieldName());
             });
         }
     }

@@ -76,15 +76,16 @@ Public Class MenuAndDialogJobsTests
     End Sub
 
     <Fact>
-    Public Sub PrintPreviewShowsTheDocumentOfEveryActiveView()
+    Public Sub PrintPreviewShowsTheDocumentOfEveryActiveViewAndLeavesItToThePrinter()
         WithViewer({"LayoutType=Tri"},
             Sub(v)
                 Dim shown As PrintDocument = Nothing
-                ' Closes the preview, and before it the box Mono shows in it when no printer is installed.
+                ' Closes the preview once it has drawn its pages, and before it the box Mono shows in it
+                ' when no printer is installed.
                 Dim t As New Timer With {.Interval = 50}
                 AddHandler t.Tick, Sub()
                                        For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Visible).OrderBy(Function(x) TypeOf x Is PrintPreviewDialog).ToList()
-                                           If TypeOf f Is PrintPreviewDialog Then shown = DirectCast(f, PrintPreviewDialog).Document
+                                           If TypeOf f Is PrintPreviewDialog Then shown = DirectCast(f, PrintPreviewDialog).Document : FindAll(Of PrintPreviewControl)(f).Single().Refresh()
                                            If TypeOf f Is PrintPreviewDialog OrElse f.GetType().Name = "MessageBoxForm" Then f.Close()
                                        Next
                                    End Sub
@@ -94,6 +95,7 @@ Public Class MenuAndDialogJobsTests
                 Assert.Same(Doc(v), shown)
                 Assert.Equal(3, Doc(v).FileNames.Length)
                 Assert.Equal(Frame(v, 5).GetImageProperties(), Doc(v).Texts(2))
+                Assert.IsType(Of StandardPrintController)(Doc(v).PrintController)
             End Sub)
     End Sub
 

@@ -81,6 +81,47 @@ Public Class ToolbarJobsTests
             End Sub)
     End Sub
 
+    Private Shared Sub ChooseLayouts(ByVal v As MivolorViewer, ByVal ParamArray items As String())
+        For Each name As String In items
+            DirectCast(Item(v, name & "ToolStripMenuItem"), ToolStripMenuItem).PerformClick()
+            Application.DoEvents()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub EveryActiveViewIsShownAfterEachLayoutSwitch()
+        WithViewer({"LayoutType=Mono"},
+            Sub(v)
+                For Each layout As String In {"FourViews", "Single", "Dual", "FourViews", "Dual"}
+                    ChooseLayouts(v, layout)
+                    Assert.All({1, 2, 3, 4, 5}.Where(Function(i) v.IsViewActive(i)), Sub(i) Assert.True(Frame(v, i).Visible AndAlso Frame(v, i).Width > 0 AndAlso Frame(v, i).Height > 0, layout & " view " & i))
+                Next
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AnOrthoViewStaysOrthoOverLayoutSwitches()
+        WithViewer({"LayoutType=Mono", "DualViewFrame1Mode=ORTHO", "DualViewFrame3Mode=NORTH"},
+            Sub(v)
+                ChooseLayouts(v, "Dual", "Single", "Dual")
+                Assert.Equal({"MOSAIC", "DISCRETE"}, {v.GetViewType(1), v.GetViewType(3)})
+                Assert.Equal({"ORTHO", "NORTH"}, {Stored("DualViewFrame1Mode"), Stored("DualViewFrame3Mode")})
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub LayoutSwitchesOpenEachViewAtItsStoredZoomAndKeepTheStoredZooms()
+        Dim zooms As String() = {"MonoViewFrame3Zoom=19", "TriViewFrame3Zoom=16", "TriViewFrame4Zoom=17", "TriViewFrame5Zoom=18", "DualViewFrame1Zoom=15", "DualViewFrame3Zoom=18"}
+        WithViewer({"LayoutType=Mono", "MonoViewFrame3Mode=ORTHO", "TriViewFrame3Mode=ORTHO", "TriViewFrame4Mode=ORTHO", "TriViewFrame5Mode=ORTHO", "DualViewFrame1Mode=ORTHO", "DualViewFrame3Mode=ORTHO"}.Concat(zooms).ToArray(),
+            Sub(v)
+                ChooseLayouts(v, "ThreeViews")
+                Assert.Equal({16, 17, 18}, {3, 4, 5}.Select(Function(i) MapOf(v, i).OrthoZoom))
+                ChooseLayouts(v, "Single", "Dual")
+                Assert.Equal({15, 18}, {1, 3}.Select(Function(i) MapOf(v, i).OrthoZoom))
+                Assert.Equal(zooms, zooms.Select(Function(z) z.Split("="c)(0) & "=" & Stored(z.Split("="c)(0))))
+            End Sub)
+    End Sub
+
     <Fact>
     Public Sub GoToXyPicksAShippedProjectionRefusesANonNumberAndPansEveryActiveView()
         WithShippedEpsg(Sub() WithViewer({"LayoutType=Dual", "EPSGMostUsed=3785"}.Concat(Wgs84Link).ToArray(),

@@ -35,6 +35,12 @@ namespace AlvaVo.Tests
         private static void Click(ToolStripItem item) =>
             Click(item.Owner, item.Bounds.X + item.Bounds.Width / 2, item.Bounds.Y + item.Bounds.Height / 2);
 
+        private static ToolStripItem ToolbarItem(MivolorViewer viewer, string name) =>
+            All(viewer).OfType<ToolStrip>().Single(t => t.Name == "toolStrip1").Items[name];
+
+        private static Control MapOf(MivolorViewer viewer, int view) =>
+            All(All(viewer).OfType<ViewFrame>().Single(f => f.ViewIndex == view)).Single(c => c.GetType().Name == "Map");
+
         // Opens the shared viewer with these settings for one test; then the viewer and the registry get
         // their values back, and the viewer is hidden again for the next test's host to show it.
         private static void WithSettings(string[] settings, Action<MivolorViewer> test)
@@ -85,8 +91,8 @@ namespace AlvaVo.Tests
                 Controller.GoToCoord((int)Host.Handle, 1500, 11.51, 55.5);
                 Assert.Equal(11.51, Controller.GetMainViewCenterX(), 6);
 
-                ToolStripItem bearing = All(viewer).OfType<ToolStrip>().Single(t => t.Name == "toolStrip1").Items["BearingStripButton"];
-                Control map = All(All(viewer).OfType<ViewFrame>().Single(f => f.ViewIndex == 1)).Single(c => c.GetType().Name == "Map");
+                ToolStripItem bearing = ToolbarItem(viewer, "BearingStripButton");
+                Control map = MapOf(viewer, 1);
                 Click(bearing);
                 Click(map, 100, 100);
                 Click(map, 200, 100);
@@ -112,8 +118,8 @@ namespace AlvaVo.Tests
             {
                 double measured = 0;
                 viewer.LocationMeasured += (x, y, table, field) => measured = x;
-                Click(All(viewer).OfType<ToolStrip>().Single(t => t.Name == "toolStrip1").Items["LocationStripButton"]);
-                Click(All(All(viewer).OfType<ViewFrame>().Single(f => f.ViewIndex == 3)).Single(c => c.GetType().Name == "Map"), 100, 100);
+                Click(ToolbarItem(viewer, "LocationStripButton"));
+                Click(MapOf(viewer, 3), 100, 100);
                 Assert.NotEqual(0, measured);
                 Assert.Equal(measured, Controller.GetLastMeasure());
                 Assert.Equal("East", Controller.GetCurrentFieldName());

@@ -103,10 +103,11 @@ namespace ControlMivolorCustomActions.Tests
         [Fact]
         public void GeoMediaUninstallCountsDownTheRemovedCommandsOnlyAndNeverBelowZero()
         {
+            Registry.LocalMachine.CreateSubKey(@"Software\Fentafen").Close();
             UserCommands(GeoMediaKey, 0, "mine");
             UserCommands(GeoMedia2Key, 3, "41001");
 
-            Run("geomedia", true);
+            Assert.Equal(0, Run("geomedia", true));
 
             RegistryKey emptied = Registry.CurrentUser.OpenSubKey(GeoMediaKey);
             Assert.Empty(emptied.GetSubKeyNames());
@@ -200,6 +201,18 @@ namespace ControlMivolorCustomActions.Tests
 
             Assert.Equal(0, Run("microstation8.11", true));
             Assert.Empty(Directory.GetFiles(mdlapps));
+        }
+
+        [Fact]
+        public void MicroStation811UninstallWithoutTheProductKeyShowsNoError()
+        {
+            var shown = new List<string>();
+            var timer = new Timer { Interval = 100 };
+            timer.Tick += (s, e) => Application.OpenForms.Cast<Form>().ToList().ForEach(form => { shown.Add(form.Text); form.Close(); });
+            timer.Start();
+            Assert.Equal(0, Run("microstation8.11", true));
+            timer.Stop();
+            Assert.Empty(shown);
         }
 
         [Fact]

@@ -104,6 +104,11 @@ namespace ControlMivolorCustomActions
                     foreach (GISInstallData data in gisInstallData)
                     {
                         string destionationPath = data.Path;
+                        // Nothing was copied where there is no path, as on the copy side
+                        if (string.IsNullOrEmpty(destionationPath))
+                        {
+                            continue;
+                        }
                         string metaDataFile = Path.Combine(destionationPath, MivolorInstallMetaDataFile);
 
                         // Nothing was copied here

@@ -77,12 +77,12 @@ namespace ControlMivolorCustomActions.PluginInstallers
                 base.Uninstall(savedState);
 
                 RegistryKey localMachine = Registry.LocalMachine;
-                // Only the product subtree and its values are deleted; the parent Fentafen key is
-                // kept.
+                // Only the product subtree and its values are deleted, when it exists; the parent
+                // Fentafen key is kept.
                 RegistryKey fentafenKey = localMachine.OpenSubKey(@"Software\Fentafen", true);
                 if (fentafenKey != null)
                 {
-                    fentafenKey.DeleteSubKeyTree("Mivolor 2.0 Plugin For Geomedia");
+                    fentafenKey.DeleteSubKeyTree("Mivolor 2.0 Plugin For Geomedia", false);
                     fentafenKey.Close();
                 }
 
@@ -140,6 +140,7 @@ namespace ControlMivolorCustomActions.PluginInstallers
                         }
                         else
                         {
+                            indexKey.Close();
                             index++;
                         }
                     }

@@ -78,11 +78,11 @@ namespace ControlMivolorCustomActions.PluginInstallers
                 RegistryKey msKey = localMachine.OpenSubKey(@"Software\Bentley\MicroStation", false);
                 installDirs = new List<string>();
                 if (msKey != null)
+                using (msKey)
                 {
                     foreach (string subKeyName in msKey.GetSubKeyNames())
                     {
-                        RegistryKey subKey = msKey.OpenSubKey(subKeyName);
-
+                        using (RegistryKey subKey = msKey.OpenSubKey(subKeyName))
                         if (subKeyName == "08.01" || subKeyName == "08.05")
                         {
                             if (subKey.GetValue("PathName") != null)
@@ -118,7 +118,6 @@ namespace ControlMivolorCustomActions.PluginInstallers
                             }
                         }
                     }
-                    msKey.Close();
                 }
 
                 // The user can edit the detected list. If the dialog is cancelled, the detected
@@ -129,6 +128,7 @@ namespace ControlMivolorCustomActions.PluginInstallers
                 {
                     installDirs = form.InstallFolders;
                 }
+                form.Dispose();
                 if (installDirs.Count == 0)
                     throw new ApplicationException("No MicroStation installation folders selected.");
             }
@@ -233,7 +233,8 @@ namespace ControlMivolorCustomActions.PluginInstallers
                         File.Delete(fullDirNames[i] + @"\Workspace\Interfaces\MicroStation\FentafenMivoLor31\ustn.r01");
                         Directory.Delete(fullDirNames[i] + @"\Workspace\Interfaces\MicroStation\FentafenMivoLor31");
                     }
-                    File.Delete(fullDirNames[i] + @"\Workspace\Users\FentafenMivoLor31.ucf");
+                    if (Directory.Exists(fullDirNames[i] + @"\Workspace\Users"))
+                        File.Delete(fullDirNames[i] + @"\Workspace\Users\FentafenMivoLor31.ucf");
                 }
 
 

@@ -23,14 +23,19 @@ Public Class BLVBProxySettings
             If IsProxyEnabled() Then
                 ' A missing ProxyServer value throws here; the catch logs it and the method
                 ' returns Nothing.
-                Dim ps As String = Registry.CurrentUser.OpenSubKey(PROXY_SETTINGS_PATH).GetValue(PROXY_SETTINGS_KEY_SERVER).ToString()
+                Dim ps As String
+                Using key As RegistryKey = Registry.CurrentUser.OpenSubKey(PROXY_SETTINGS_PATH)
+                    ps = key.GetValue(PROXY_SETTINGS_KEY_SERVER).ToString()
+                End Using
 
-                ' Only a leading "http=" is removed, in any letter case. For example,
-                ' "HTTP=proxy:8080" gives "proxy:8080". Any other text is returned whole.
-                If (ps.ToLower().StartsWith("http=")) Then
-                    Logger.WriteEntry("ProxyServer from registry: " + ps.Substring(5), "Information")
+                ' Per-protocol entries are separated by ';'. The "http=" entry is used without its
+                ' prefix, in any letter case. For example, "ftp=f:21;HTTP=proxy:8080" gives
+                ' "proxy:8080". Text without such an entry is returned whole.
+                Dim http As String = ps.Split(";"c).FirstOrDefault(Function(entry) entry.ToLower().StartsWith("http="))
+                If (http IsNot Nothing) Then
+                    Logger.WriteEntry("ProxyServer from registry: " + http.Substring(5), "Information")
 
-                    Return ps.Substring(5)
+                    Return http.Substring(5)
                 Else
                     Logger.WriteEntry("ProxyServer from registry: " + ps, "Information")
 
@@ -48,9 +53,11 @@ Public Class BLVBProxySettings
 
     Public Function IsProxyEnabled() As Boolean
         Try
-            If Registry.CurrentUser.OpenSubKey(PROXY_SETTINGS_PATH) IsNot Nothing Then
+            Dim key As RegistryKey = Registry.CurrentUser.OpenSubKey(PROXY_SETTINGS_PATH)
+            If key IsNot Nothing Then
                 ' CInt of a missing value is 0, so an absent ProxyEnable counts as disabled.
-                Dim enabled As Boolean = CInt(Registry.CurrentUser.OpenSubKey(PROXY_SETTINGS_PATH).GetValue(PROXY_SETTINGS_KEY_ENABLED)) <> 0
+                Dim enabled As Boolean = CInt(key.GetValue(PROXY_SETTINGS_KEY_ENABLED)) <> 0
+                key.Close()
 
                 If (enabled) Then
                     Return True
@@ -86,7 +93,7 @@ Public Class BLVBProxySettings
             If autoLogin Then
                 tryCounter += 1
 
-                Return String.Format("{0}:{1}", UserSettings.Settings.ProxyUser, UserSettings.Settings.ProxyPassword)
+                Return Authorization(scheme, UserSettings.Settings.ProxyUser, UserSettings.Settings.ProxyPassword)
             Else
                 ' Starts a new count, so credentials saved from the dialog are used once before
                 ' being cleared.
@@ -107,9 +114,8 @@ Public Class BLVBProxySettings
                 ' Saved so that later calls take the autoLogin path without showing the dialog.
                 UserSettings.Settings.SaveGeneralUserSettings()
 
-                ' Returns the plain "user:password" for every scheme. Scheme and realm are not
-                ' used.
-                Return String.Format("{0}:{1}", proxyUser, proxyPassword)
+                ' The realm is not used.
+                Return Authorization(scheme, proxyUser, proxyPassword)
             Else
                 Logger.WriteEntry("GetProxyAuthorization - proxy not configurated cancel by user", "Warning")
             End If
@@ -118,6 +124,15 @@ Public Class BLVBProxySettings
         End Try
 
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' "user:password", base64-encoded for the basic scheme, as the format above says.
+    ''' </summary>
+    Private Shared Function Authorization(ByVal scheme As BSDKW.BProxySettings.BLAuthenticationScheme, ByVal user As String, ByVal password As String) As String
+        Dim credentials As String = String.Format("{0}:{1}", user, password)
+        If scheme = BSDKW.BProxySettings.BLAuthenticationScheme.Basic Then Return Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(credentials))
+        Return credentials
     End Function
 
 End Class

@@ -69,6 +69,7 @@ Partial Class CoordinateForm
         'btnOK
         '
         Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.btnOK.Enabled = False
         Me.btnOK.ImeMode = System.Windows.Forms.ImeMode.NoControl
         Me.btnOK.Location = New System.Drawing.Point(108, 98)
         Me.btnOK.Name = "btnOK"

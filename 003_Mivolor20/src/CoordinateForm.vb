@@ -126,18 +126,19 @@ Partial Class CoordinateForm
             If System.IO.File.Exists(folderp) = False Then
                 MessageBox.Show(msg + " (" + folderp + ")")
             Else
-                Dim f As New ProjectionForm(_coordinates.EPSG, _coordinates.EPSGName, _coordinates.EPSGParams)
+                Using f As New ProjectionForm(_coordinates.EPSG, _coordinates.EPSGName, _coordinates.EPSGParams)
 
-                Cursor = Cursors.WaitCursor
+                    Cursor = Cursors.WaitCursor
 
-                Cursor = Cursors.Default
-                ' The projection is replaced only on OK. Cancel keeps the previous one.
-                If f.ShowDialog(Me) = DialogResult.OK Then
-                    txtEPSGLink.Text = String.Format("{0} (EPSG:{1})", f.EPSGName, f.EPSG)
-                    _coordinates.EPSG = f.EPSG
-                    _coordinates.EPSGName = f.EPSGName
-                    _coordinates.EPSGParams = f.EPSGParams
-                End If
+                    Cursor = Cursors.Default
+                    ' The projection is replaced only on OK. Cancel keeps the previous one.
+                    If f.ShowDialog(Me) = DialogResult.OK Then
+                        txtEPSGLink.Text = String.Format("{0} (EPSG:{1})", f.EPSGName, f.EPSG)
+                        _coordinates.EPSG = f.EPSG
+                        _coordinates.EPSGName = f.EPSGName
+                        _coordinates.EPSGParams = f.EPSGParams
+                    End If
+                End Using
             End If
         End If
     End Sub

@@ -53,6 +53,8 @@ Public NotInheritable Class DTHasher
       strResult = strHashData
     Catch ex As Exception
       MessageBox.Show(ex.Message, "Error!", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+    Finally
+      If oFileStream IsNot Nothing Then oFileStream.Close()
     End Try
 
     Return strResult

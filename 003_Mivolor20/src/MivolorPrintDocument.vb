@@ -53,6 +53,7 @@ Public Class MivolorPrintDocument
             e.Graphics.DrawImage(img, xPos, yPos)
 
             yPos = yPos + img.Height
+            img.Dispose()
 
             For i As Integer = 0 To arrayText.Length - 1
                 ' alpha starts at 1, so the first line sits 16 units below the image and the next
@@ -60,6 +61,7 @@ Public Class MivolorPrintDocument
                 e.Graphics.DrawString(arrayText(i), fnt, Brushes.Black, xPos, yPos + (alpha * fntheigt))
                 alpha = alpha + 1
             Next
+            fnt.Dispose()
         Catch ex As Exception
             Logger.WriteEntry(String.Format("{0} : {1} {2}", "MivolorPrintDocument.vb", "PrintPage", ex.ToString), "Error")
         End Try

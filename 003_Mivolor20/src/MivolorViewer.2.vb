@@ -527,6 +527,7 @@ Partial Public Class MivolorViewer
             _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, _
                        "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs",
                         x, y, errorText)
+            If errorText <> String.Empty Then Throw New ApplicationException(errorText)
 
             Dim addToViewStart As Integer = 1
             Dim addToViewEnd As Integer = 5
@@ -570,6 +571,7 @@ Partial Public Class MivolorViewer
             _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, _
                        "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs",
                         x, y, errorText)
+            If errorText <> String.Empty Then Throw New ApplicationException(errorText)
 
             Dim addToViewStart As Integer = 1
             Dim addToViewEnd As Integer = 5

@@ -40,6 +40,7 @@ Partial Public Class MivolorViewer
             Dim iStart, iEnd As Integer
             'nézet iterálása
             _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, pszError)
+            If pszError <> String.Empty Then Throw New ApplicationException(pszError)
 
 
             ' viewIndex 0 walks views 1 to 5, and any other value walks only that view. For
@@ -112,6 +113,7 @@ Partial Public Class MivolorViewer
             Dim iStart, iEnd As Integer
 
             _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, pszError)
+            If pszError <> String.Empty Then Throw New ApplicationException(pszError)
 
 
             iStart = 1
@@ -172,6 +174,7 @@ Partial Public Class MivolorViewer
             Dim iStart, iEnd As Integer
 
             _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, pszError)
+            If pszError <> String.Empty Then Throw New ApplicationException(pszError)
 
 
             iStart = 1
@@ -273,7 +276,9 @@ Partial Public Class MivolorViewer
             Dim iStart, iEnd As Integer
             ' The GeographicText is built once, and the same instance is added to every matching
             ' layer. x and y are reprojected from LinkEPSG like the other add methods' coordinates.
-            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, String.Empty)
+            Dim pszError As String = String.Empty
+            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, pszError)
+            If pszError <> String.Empty Then Throw New ApplicationException(pszError)
             geographicText = New Geometries.GeographicText(New Geometries.Point(x, y), text)
 
             'nézet iterálása

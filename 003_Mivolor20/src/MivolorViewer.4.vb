@@ -140,7 +140,10 @@ Partial Public Class MivolorViewer
             If viewIndex < 0 OrElse viewIndex > 5 Then Return
             ' The file is read before the loop. A bad path throws once, is logged, and leaves
             ' every layer unchanged.
-            Dim newTextureBrush As New TextureBrush(Bitmap.FromFile(path))
+            Dim newTextureBrush As TextureBrush
+            Using image As Image = Bitmap.FromFile(path)
+                newTextureBrush = New TextureBrush(image)
+            End Using
             Dim startIndex, endIndex As Integer
             startIndex = 1
             endIndex = 5

@@ -14,7 +14,7 @@ Partial Public Class MivolorViewer
     ''' </remarks>
     Private Sub ExportStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExportStripMenuItem.Click
         ' An exception ends the loop. Images and world files already written for earlier views
-        ' stay on disk, and the error is only logged.
+        ' stay on disk, and the error is logged and shown.
         Try
             Dim dia As New SaveFileDialog
 
@@ -41,6 +41,7 @@ Partial Public Class MivolorViewer
                 Dim b As Bitmap
                 b = _activeviewframes(i).MapMain.ExportMapToBitmap(False)
                 b.Save(fname, System.Drawing.Imaging.ImageFormat.Jpeg)
+                b.Dispose()
 
                 ' World files are written only for Ortho views; other views get just the JPEG.
                 If _activeviewframes(i).MapMain.View = ViewType.Ortho Then
@@ -55,8 +56,8 @@ Partial Public Class MivolorViewer
                     Dim w As Double = -pixelSize
                     Dim b1 As Double = 0, b2 As Double = 0
 
-                    ' Half a pixel is added or subtracted because a world file gives the centre of
-                    ' the upper-left pixel, not its corner.
+                    ' Half a pixel is added or subtracted, towards the inside of the extent, because a
+                    ' world file gives the centre of the upper-left pixel, not its corner.
                     Dim mb As Bounds = _activeviewframes(i).MapMain.Extent,
                     x0 As Double = mb.Left + pixelSize / 2,
                     y0 As Double = mb.Top - pixelSize / 2
@@ -69,14 +70,14 @@ Partial Public Class MivolorViewer
                         w = pixelSize
                         b1 = 0
                         b2 = 0
-                        x0 = mb.Right + pixelSize / 2
-                        y0 = mb.Bottom - pixelSize / 2
+                        x0 = mb.Right - pixelSize / 2
+                        y0 = mb.Bottom + pixelSize / 2
                     ElseIf _activeviewframes(i).MapMain.Orientation = OrientationType.SouthOriented Then
                         D = 0
                         w = 0
                         b1 = -pixelSize
                         b2 = -pixelSize
-                        x0 = mb.Right + pixelSize / 2
+                        x0 = mb.Right - pixelSize / 2
                         y0 = mb.Top - pixelSize / 2
                     ElseIf _activeviewframes(i).MapMain.Orientation = OrientationType.WestOriented Then
                         D = 0
@@ -84,7 +85,7 @@ Partial Public Class MivolorViewer
                         b1 = pixelSize
                         b2 = pixelSize
                         x0 = mb.Left + pixelSize / 2
-                        y0 = mb.Bottom - pixelSize / 2
+                        y0 = mb.Bottom + pixelSize / 2
                     End If
 
                     ' The world file sits next to the image with the same name and a .jgw
@@ -113,6 +114,7 @@ Partial Public Class MivolorViewer
 
         Catch ex As Exception
             Logger.WriteEntry(String.Format("{0} : {1} {2}", "MivolorViewer.vb", "ExportStripMenuItem_Click", ex.ToString), "Error")
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 

@@ -218,10 +218,10 @@ Partial Public Class MivolorViewer
             Logger.WriteEntries(New String() {"GoToCoord", String.Format("X: {0}; Y: {1} [{2} {3} {4}]", x.ToString(_numberFormat_EnUS), y.ToString(_numberFormat_EnUS), epsg.ToString(), epsgname, epsgparams)}, "Information")
             Dim errorText As String = String.Empty
             _proj.Reproject(epsg, 3785, epsgparams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, errorText)
-            ' A failed reprojection is only logged. Panning and saving go ahead with whatever x
-            ' and y then hold.
+            ' A failed reprojection is logged, and nothing is panned or saved.
             If errorText <> String.Empty Then
                 Logger.WriteEntry(String.Format("Error when reprojecting {0} {1} from {2} to {3}: {4}", x_orig, y_orig, epsgname, "Spherical Mercator", errorText), "Error")
+                Exit Sub
             End If
             ' Always pan in EPSG:3785
             For Each frame As ViewFrame In _activeviewframes

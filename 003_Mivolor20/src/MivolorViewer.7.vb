@@ -421,6 +421,7 @@ Partial Public Class MivolorViewer
                     bmp = _activeviewframes(i).MapMain.ExportMapToBitmap(True)
                 End If
                 bmp.Save(fileName, ImageFormat.Jpeg)
+                bmp.Dispose()
 
             Next
             Return res

@@ -75,7 +75,9 @@ Public Class MultiFileBrowserControl
         ' stays, and PathsChanged is not raised.
         For i As Integer = Me.tblControl.Controls.Count - 1 To 0 Step -1
             If TypeOf tblControl.Controls(i) Is MultiFileBrowserControlItem Then
+                Dim item As Control = Me.tblControl.Controls(i)
                 Me.tblControl.Controls.RemoveAt(i)
+                item.Dispose()
             End If
         Next
     End Sub
@@ -119,6 +121,7 @@ Public Class MultiFileBrowserControl
             If (Object.ReferenceEquals(ctrl, sender)) Then Exit For
         Next
         Me.tblControl.Controls.RemoveAt(index)
+        CType(sender, Control).Dispose()
         Me.OnPathsChanged()
     End Sub
 

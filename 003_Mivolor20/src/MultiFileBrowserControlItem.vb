@@ -44,17 +44,19 @@ Public Class MultiFileBrowserControlItem
     Protected Sub SelectFile()
         Select Case Me.SelectionMode
             Case SelectionMode.File
-                Dim dialog As New OpenFileDialog()
-                If (dialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
-                    Me.txtSelectedPath.Text = dialog.FileName
-                    Me.OnSelectedPathChanged()
-                End If
+                Using dialog As New OpenFileDialog()
+                    If (dialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
+                        Me.txtSelectedPath.Text = dialog.FileName
+                        Me.OnSelectedPathChanged()
+                    End If
+                End Using
             Case SelectionMode.Folder
-                Dim dialog As New FolderBrowserDialog()
-                If (dialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
-                    Me.txtSelectedPath.Text = dialog.SelectedPath
-                    Me.OnSelectedPathChanged()
-                End If
+                Using dialog As New FolderBrowserDialog()
+                    If (dialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK) Then
+                        Me.txtSelectedPath.Text = dialog.SelectedPath
+                        Me.OnSelectedPathChanged()
+                    End If
+                End Using
         End Select
     End Sub
 

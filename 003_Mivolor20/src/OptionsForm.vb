@@ -773,7 +773,7 @@ Friend Class OptionsForm
                     ' Entries named "empty" are never offered.
                     If availableOverlays(i) <> "empty" Then
                         Dim index = ListBoxOverlays.Items.Add(availableOverlays(i))
-                        If _opt.TileOverlays.Contains(availableOverlays(i)) Then
+                        If _opt.TileOverlays.Split(","c).Contains(availableOverlays(i)) Then
                             ListBoxOverlays.SetSelected(index, True)
                         End If
                     End If

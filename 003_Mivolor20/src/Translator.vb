@@ -52,7 +52,7 @@ Class Translator
     Public Shared PrintPreviewButtonText As String = "Print preview..."
     Public Shared PageSetupButtonText As String = "Page setup..."
 
-    Public Shared LayerManagerButtonTooltip As String = "Layer manager"
+    Public Shared LayerManagerButtonTooltip As String = "Overlay vector layers over FentafenMIVOLOR imagery"
     Public Shared ZoomInButtonTooltip As String = "Zoom in"
     Public Shared ZoomOutButtonTooltip As String = "Zoom  out"
 
@@ -222,7 +222,7 @@ Class Translator
     Public Shared OptionsFormlabel18 As String = "Column for X coords:"
     Public Shared OptionsFormlabel19 As String = "Column for Y coords:"
     Public Shared OptionsFormlabel20 As String = "Column for bearings:"
-    Public Shared OptionsFormlabel26 As String = "Layout of the orientation views:"
+    Public Shared OptionsFormlabel26 As String = "Layout of the views and year for the images:"
     Public Shared OptionsFormrdoMono As String = "Single view"
     Public Shared OptionsFormrdoDual As String = "Dual view"
     Public Shared OptionsFormrdoTri As String = "Three views"
@@ -268,7 +268,7 @@ Class Translator
     ''' <summary>
     ''' {0} appears more than once here and takes the same single argument each time.
     ''' </summary>
-    Public Shared AboutBoxFormDescription As String = "FentafenMIVOLOR is a Fentafen web service that publishes ortho and oblique imagery. {0}Developed using the PROJ4 library public domain licence.{0}Developed using Microsoft Interop Toolkit 2.0 for COM/.NET interop."
+    Public Shared AboutBoxFormDescription As String = "FentafenMIVOLOR is a Fentafen web service that publishes ortho and oblique imagery. {0}Developed using the Dot Spatial library public domain licence.{0}Developed using Microsoft Interop Toolkit 2.0 for COM/.NET interop."
     Public Shared AboutBoxFormOKButton As String = "OK"
 
     Public Shared ProxySettingsFormTitle As String = "Proxy settings"
@@ -535,7 +535,7 @@ Class Translator
             OptionsFormbtnProxySettings = GetTranslation("OptionsForm.btnProxySettings", "Proxy settings...")
             OptionsFormbtnDeleteCache = GetTranslation("OptionsForm.btnDeleteCache", "Delete cache")
             OptionsFormchkFastObliqueOverlay = GetTranslation("OptionsForm.chkFastObliqueOverlay", "Faster oblique overlays using interpolation")
-            OptionsFormlblFastObliqueOverlayNumPoints = GetTranslation("OptionsForm.lblFastObliqueOverlayNumPoints", "Points of interpolation:")
+            OptionsFormlblFastObliqueOverlayNumPoints = GetTranslation("OptionsForm.lblFastObliqueOverlayNumPoints", "Points for interpolation:")
             OptionsFormlblTileOverlayLayername = GetTranslation("OptionsForm.lblTileOverlayLayername", "Tile layer to overlay from server:")
             OptionsFormlblBaseLayerPriority = GetTranslation("OptionsForm.lblBaseLayerPriority", "Baselayer priority")
 

@@ -127,8 +127,8 @@ Class UserSettings
        ''' <param name="orientation"></param>
        ''' <remarks></remarks>
        Public Shared Sub ModeToViewAndOrientation(ByVal mode As String, ByRef view As ViewType, ByRef orientation As OrientationType)
-           ' Here only "ORTHO" selects the ortho view. "MOSAIC" falls into the oblique branch.
-           If mode.Contains("ORTHO") Then
+           ' As in ModeToView, "MOSAIC" also selects the ortho view.
+           If mode.Contains("ORTHO") OrElse mode.Contains("MOSAIC") Then
                view = ViewType.ORTHO
                ' An ortho mode without a known direction prefix keeps UNOBLIQUED.
                orientation = OrientationType.UNOBLIQUED

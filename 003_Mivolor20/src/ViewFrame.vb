@@ -92,7 +92,7 @@ Public Class ViewFrame
 
     ''' <summary>
     ''' Reprojects the stored extents in place from one projection to the other. The visible corners
-    ''' and the total corners are converted in two passes. Both pass their arrays in UL, UR, LL, LR
+    ''' with the centre and the total corners are converted in two passes. Both pass their arrays in UL, UR, LL, LR
     ''' order.
     ''' </summary>
     Public Sub UpdateExtents(ByVal initialEPSG As Integer, ByVal finalEPSG As Integer, ByVal initialParams As String, ByVal finalParams As String)
@@ -110,6 +110,8 @@ Public Class ViewFrame
         Me.VisibleLLy = y(2)
         Me.VisibleLRx = x(3)
         Me.VisibleLRy = y(3)
+        Me.Centerx = x(4)
+        Me.Centery = y(4)
 
         ' Only the four total corners are converted here, so the arrays shrink to four elements.
         ReDim x(0 To 3), y(0 To 3)
@@ -218,6 +220,7 @@ Public Class ViewFrame
                 linesPerPage += 1
             Next
             bm.Dispose()
+            printFont.Dispose()
             printFont = Nothing
 
         Catch er As Exception

@@ -30,6 +30,13 @@ Public Class HostApiStateTests
                 Assert.Equal({"CenterMapAtView True", "Area Area", "Layout Dual"}, events)
                 Assert.True(v.CenterMapAtView)
                 Assert.True(v.IsViewActive(1))
+
+                ' A point in a link projection that cannot be read moves no view and is not kept.
+                Dim centre As Double = MapOf(v, 3).WorldPoint.X, lastX As String = Stored("LastX")
+                v.LoadSettingsString("LinkEPSG=54030" & vbCrLf & "LinkEPSGParams=+proj=robin +datum=WGS84")
+                v.GoToCoord(20, 40)
+                Assert.Equal(centre, MapOf(v, 3).WorldPoint.X)
+                Assert.Equal(lastX, Stored("LastX"))
             End Sub)
     End Sub
 

@@ -192,12 +192,13 @@ Public Class SettingsLicenceProxyLogTests
                     ' The SDK's part: it asks for credentials each time the proxy refuses it.
                     Dim sdk As BProxySettings = BSDK.ProxySettings
                     Dim ask = Function() sdk.GetProxyAuthorization(BProxySettings.BLAuthenticationScheme.Basic, "proxy")
-                    Assert.Equal("sam:pw0", ask())
+                    Dim basic = Function(credentials As String) Convert.ToBase64String(System.Text.Encoding.UTF8.GetBytes(credentials))
+                    Assert.Equal(basic("sam:pw0"), ask())
                     Assert.Empty(asked)
-                    Assert.Equal("ann:pw1", ask())
+                    Assert.Equal(basic("ann:pw1"), ask())
                     Assert.Equal({"proxy.example:3128"}, asked)
                     Assert.Equal("ann", NewOptions().ProxyUser)
-                    Assert.Equal("ann:pw1", ask())
+                    Assert.Equal(basic("ann:pw1"), ask())
                     Assert.Null(ask())
                     Assert.Equal(2, asked.Count)
                 End Using

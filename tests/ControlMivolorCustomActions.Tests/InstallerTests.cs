@@ -122,7 +122,7 @@ namespace ControlMivolorCustomActions.Tests
             var timer = new Timer { Interval = 100 };
             timer.Tick += (s, e) =>
             {
-                Form1 form = Application.OpenForms.OfType<Form1>().FirstOrDefault();
+                MicroStationFoldersForm form = Application.OpenForms.OfType<MicroStationFoldersForm>().FirstOrDefault();
                 if (form == null)
                     return;
                 timer.Stop();

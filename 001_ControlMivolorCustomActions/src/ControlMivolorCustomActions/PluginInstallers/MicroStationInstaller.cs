@@ -122,7 +122,7 @@ namespace ControlMivolorCustomActions.PluginInstallers
 
                 // The user can edit the detected list. If the dialog is cancelled, the detected
                 // list is used as is. An empty result stops the install.
-                Form1 form = new Form1();
+                MicroStationFoldersForm form = new MicroStationFoldersForm();
                 form.InstallFolders = installDirs;
                 if (form.ShowDialog() == System.Windows.Forms.DialogResult.OK)
                 {
@@ -214,11 +214,11 @@ namespace ControlMivolorCustomActions.PluginInstallers
 
             try
             {
-                string bomPath = @"Software\Fentafen\Mivolor 3.1 Plugin For MicroStation";
+                string productKeyPath = @"Software\Fentafen\Mivolor 3.1 Plugin For MicroStation";
                 RegistryKey localMachine = Registry.LocalMachine;
                 // The folders to clean come from the values written in Commit, not from
                 // savedState.
-                RegistryKey customActionsKey = localMachine.OpenSubKey(bomPath, true);
+                RegistryKey customActionsKey = localMachine.OpenSubKey(productKeyPath, true);
                 string targetDir = customActionsKey.GetValue("Path").ToString();
                 string idirs = customActionsKey.GetValue("InstallDirs").ToString();
                 customActionsKey.Close();
@@ -240,7 +240,6 @@ namespace ControlMivolorCustomActions.PluginInstallers
 
 
                 // The product key is removed last, because the file paths are read from it first.
-                localMachine = Registry.LocalMachine;
                 RegistryKey fentafenKey = localMachine.OpenSubKey(@"Software\Fentafen", true);
                 fentafenKey.DeleteSubKeyTree("Mivolor 3.1 Plugin For MicroStation");
                 fentafenKey.Close();

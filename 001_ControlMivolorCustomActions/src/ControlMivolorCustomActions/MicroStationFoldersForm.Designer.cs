@@ -1,6 +1,6 @@
 namespace ControlMivolorCustomActions
 {
-    partial class Form1
+    partial class MicroStationFoldersForm
     {
         #region Windows Form Designer generated code
 
@@ -65,7 +65,7 @@ namespace ControlMivolorCustomActions
             this.buttonCancel.TabIndex = 4;
             this.buttonCancel.Text = "Cancel";
             // 
-            // Form1
+            // MicroStationFoldersForm
             // 
             this.AcceptButton = this.buttonOK;
             this.CancelButton = this.buttonCancel;
@@ -79,7 +79,7 @@ namespace ControlMivolorCustomActions
             this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
             this.MaximizeBox = false;
             this.MinimizeBox = false;
-            this.Name = "Form1";
+            this.Name = "MicroStationFoldersForm";
             this.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen;
             this.Text = "MicroStation folders";
             this.ResumeLayout(false);

@@ -9,9 +9,9 @@ namespace ControlMivolorCustomActions
     /// Shows the MicroStation folders the installer detected and lets the user add or remove
     /// folders before the customization files are copied.
     /// </summary>
-    public partial class Form1 : Form
+    public partial class MicroStationFoldersForm : Form
     {
-        public Form1()
+        public MicroStationFoldersForm()
         {
             InitializeComponent();
         }

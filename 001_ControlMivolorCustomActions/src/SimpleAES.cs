@@ -18,7 +18,7 @@ public static class SimpleAES
     /// <returns>base64 encrypted format</returns>
     internal static string EncryptString(this string ClearText)
     {
-        var bytes1 = Encoding.UTF8.GetBytes(ClearText);
+        var clearBytes = Encoding.UTF8.GetBytes(ClearText);
         // Gives the .NET Framework default, Rijndael. Decryption must use the same algorithm, key
         // and IV.
         SymmetricAlgorithm sa = SymmetricAlgorithm.Create();
@@ -27,7 +27,7 @@ public static class SimpleAES
         // 32 ASCII characters give a 256-bit key. The 16-byte IV matches the 128-bit block.
         byte[] key = Encoding.ASCII.GetBytes("KEY_PLACEHOLDER_KEY_PLACEHOLDER_");
         CryptoStream cs = new CryptoStream(ms, sa.CreateEncryptor(key, rgbIV), CryptoStreamMode.Write);
-        cs.Write(bytes1, 0, bytes1.Length);
+        cs.Write(clearBytes, 0, clearBytes.Length);
         // Closing writes the final padded block, so it must come before ms.ToArray().
         cs.Close();
         return Convert.ToBase64String(ms.ToArray());
@@ -42,13 +42,13 @@ public static class SimpleAES
     internal static string DecryptString(this string EncryptedText)
     {
         // Throws FormatException if the input is not valid base64.
-        byte[] bytes1 = Convert.FromBase64String(EncryptedText);
+        byte[] encryptedBytes = Convert.FromBase64String(EncryptedText);
         MemoryStream ms = new MemoryStream();
         SymmetricAlgorithm sa = SymmetricAlgorithm.Create();
         byte[] rgbIV = Encoding.ASCII.GetBytes("IV_PLACEHOLDER__");
         byte[] key = Encoding.ASCII.GetBytes("KEY_PLACEHOLDER_KEY_PLACEHOLDER_");
         CryptoStream cs = new CryptoStream(ms, sa.CreateDecryptor(key, rgbIV), CryptoStreamMode.Write);
-        cs.Write(bytes1, 0, bytes1.Length);
+        cs.Write(encryptedBytes, 0, encryptedBytes.Length);
         cs.Close();
         return Encoding.UTF8.GetString(ms.ToArray());
     }

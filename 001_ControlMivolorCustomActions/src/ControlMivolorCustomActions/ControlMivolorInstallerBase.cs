@@ -63,8 +63,8 @@ namespace ControlMivolorCustomActions
                             // Paths are joined with '|', a character Windows does not allow in
                             // file names, so the uninstall side can split them back apart without
                             // ambiguity.
-                            string data2 = string.Join("|", filesCopied.ToArray());
-                            string encryptedData = SimpleAES.EncryptString(data2);
+                            string fileList = string.Join("|", filesCopied.ToArray());
+                            string encryptedData = SimpleAES.EncryptString(fileList);
 
                             // Delete if exists
                             if (File.Exists(metaDataFile))

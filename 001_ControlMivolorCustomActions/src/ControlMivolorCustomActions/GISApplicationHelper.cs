@@ -26,7 +26,7 @@ namespace ControlMivolorCustomActions
 
         internal static List<GISInstallData> GetGISApplicationInstallData(InstallContext context)
         {
-            List<GISInstallData> installPath = null;
+            List<GISInstallData> installData = null;
             // Only "microstation8.11" is recognised, in any letter case. Any other value, or no
             // gis parameter, returns null.
             if (context.Parameters.ContainsKey("gis"))
@@ -34,11 +34,11 @@ namespace ControlMivolorCustomActions
                 switch (context.Parameters["gis"].ToLower())
                 {
                     case "microstation8.11":
-                        installPath = GetMicrostation8_11InstallPath(context);
+                        installData = GetMicrostation8_11InstallData(context);
                         break;                    
                 }
             }
-            return installPath;
+            return installData;
         }
 
         internal static List<string> GetFilesToBeCopied(InstallContext context, string files)
@@ -50,7 +50,7 @@ namespace ControlMivolorCustomActions
             return filesCollection.ToList();
         }
 
-        private static List<GISInstallData> GetMicrostation8_11InstallPath(InstallContext context)
+        private static List<GISInstallData> GetMicrostation8_11InstallData(InstallContext context)
         {
             string installFolderPath = null;
             string msInstallDir = null;

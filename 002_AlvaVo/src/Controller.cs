@@ -20,8 +20,6 @@ namespace AlvaVo
         private const string ViewTypeOrtho = "MOSAIC";
         private const string ViewTypeOblique = "DISCRETE";
 
-        // Methods
-
         public static bool ShowViewerForm(int hMainWnd, int miVersion)
         {
             // Reports success only; any exception while creating or showing the form turns into
@@ -1211,9 +1209,7 @@ namespace AlvaVo
         /// </summary>
         private static WindowWrapper GetWindowWrapper(int hMainWnd)
         {
-            IntPtr mainWindowPtr = new IntPtr(hMainWnd);
-            WindowWrapper mainWindow = new WindowWrapper(mainWindowPtr);
-            return mainWindow;
+            return new WindowWrapper(new IntPtr(hMainWnd));
         }
     }
 

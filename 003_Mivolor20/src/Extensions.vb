@@ -84,15 +84,14 @@ Public Module Extensions
 
   Function GetFullCacheFolder() As String
     Dim commonFolder As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
-    Dim path As String = IO.Path.Combine(commonFolder, "FentafenMIVOLOR2D", "cache")
-    Return path
+    Return IO.Path.Combine(commonFolder, "FentafenMIVOLOR2D", "cache")
   End Function
 
   Public Sub DeleteCache()
     'Delete all session files
     Dim cachePath As String = Extensions.GetFullCacheFolder()
     If System.IO.Directory.Exists(cachePath) Then
-      System.IO.Directory.Delete(Extensions.GetFullCacheFolder, True)
+      System.IO.Directory.Delete(cachePath, True)
     End If
   End Sub
 

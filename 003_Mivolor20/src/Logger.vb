@@ -86,7 +86,7 @@ Public Class Logger
             Dim filePath As String = System.IO.Path.Combine(appDataFolder, "FentafenMIVOLOR2D")
             If Not System.IO.Directory.Exists(filePath) Then System.IO.Directory.CreateDirectory(filePath)
             Return System.IO.Path.Combine(filePath, "LogMivolor.txt")
-        Catch ex2 As Exception
+        Catch ex As Exception
             Return String.Empty
         End Try
     End Function

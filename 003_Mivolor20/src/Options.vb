@@ -1684,7 +1684,7 @@ Class Options
         ' The upper-cased copy is used only by the view-mode cases, which store the upper-case
         ' form.
         Dim settingUpperValue As String = UCase(SettingValue)
-        Dim tmpValue As Object
+        Dim parsedValue As Object
 
         Select Case SettingName.Trim.ToUpper 'HERE THE SETTINGS FROM THE INI FILE THAT ARE ASIGNED TO VARIABLES
             Case "MIVOLORSERVER"
@@ -1695,18 +1695,18 @@ Class Options
                 ' TryParseEnum ignores case and returns Nothing when the text names no member; the
                 ' field then keeps its value. The boxed enum passes through CInt and is then
                 ' assigned to the enum field.
-                tmpValue = TryParseEnum(GetType(DataMode), SettingValue)
-                If Not tmpValue Is Nothing Then
-                    _mapDataMode = CInt(tmpValue)
+                parsedValue = TryParseEnum(GetType(DataMode), SettingValue)
+                If Not parsedValue Is Nothing Then
+                    _mapDataMode = CInt(parsedValue)
                 End If
             Case "FENTAFENLOCALLIBPATH"
                 _fentafenLocalLibPaths = SettingValue.PipeSplit
             Case "FENTAFENLICENSEFILEPATH"
                 _fentafenLicenseFilePaths = SettingValue.PipeSplit
             Case "DISTANCEUNITS"
-                tmpValue = TryParseEnum(GetType(DistanceUnits), SettingValue)
-                If Not tmpValue Is Nothing Then
-                    _distanceUnits = CInt(tmpValue)
+                parsedValue = TryParseEnum(GetType(DistanceUnits), SettingValue)
+                If Not parsedValue Is Nothing Then
+                    _distanceUnits = CInt(parsedValue)
                 End If
             Case "SHOWFOOTPRINT"
                 ' Boolean.TryParse sets its out argument to False when it fails. So text other
@@ -1717,9 +1717,9 @@ Class Options
             Case "SHOWEXTENSION"
                 Boolean.TryParse(SettingValue, _showExtension)
             Case "LANGUAGE"
-                tmpValue = TryParseEnum(GetType(Language), SettingValue)
-                If Not tmpValue Is Nothing Then
-                    _language = CInt(tmpValue)
+                parsedValue = TryParseEnum(GetType(Language), SettingValue)
+                If Not parsedValue Is Nothing Then
+                    _language = CInt(parsedValue)
                 End If
             Case "PRINTDISPLAYPROPERTIES"
                 Boolean.TryParse(SettingValue, _printDisplayProperties)
@@ -1749,9 +1749,9 @@ Class Options
                 End If
                 _logLevel = SettingValue
             Case "LOCATIONPROJ"
-                tmpValue = TryParseEnum(GetType(LocationMeasurementProjection), SettingValue)
-                If Not tmpValue Is Nothing Then
-                    _locationProj = CInt(tmpValue)
+                parsedValue = TryParseEnum(GetType(LocationMeasurementProjection), SettingValue)
+                If Not parsedValue Is Nothing Then
+                    _locationProj = CInt(parsedValue)
                 End If
 
             Case "TABLE"
@@ -1772,9 +1772,9 @@ Class Options
                 _columnBearing = SettingValue
 
             Case "LAYOUTTYPE"
-                tmpValue = TryParseEnum(GetType(Layout), SettingValue)
-                If Not tmpValue Is Nothing Then
-                    _layoutType = CInt(tmpValue)
+                parsedValue = TryParseEnum(GetType(Layout), SettingValue)
+                If Not parsedValue Is Nothing Then
+                    _layoutType = CInt(parsedValue)
                 End If
             Case "DUALSPLITCONTAINER1"
                 If IsNumeric(SettingValue) Then

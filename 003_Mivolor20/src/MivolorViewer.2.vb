@@ -83,8 +83,7 @@ Partial Public Class MivolorViewer
         ' Returns the upper-cased name of the view's type enum, or an empty string for an index
         ' outside 1 to 5.
         If viewIndex < 1 OrElse viewIndex > 5 Then Return String.Empty
-        Dim viewname As String = CType(_viewframes(viewIndex - 1).MapMain.View, Mivolor.Controls.View.Types).ToString.ToUpper
-        Return viewname
+        Return CType(_viewframes(viewIndex - 1).MapMain.View, Mivolor.Controls.View.Types).ToString.ToUpper
     End Function
 #Region "Points"
 
@@ -401,8 +400,8 @@ Partial Public Class MivolorViewer
             Try
                 ' The folder sits under the roaming application data folder and is created on
                 ' first access. Any failure gives an empty string.
-                Dim tempPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
-                Dim fullDirectoryPath As String = IO.Path.Combine(tempPath, "FentafenMIVOLOR2D\icons")
+                Dim appDataPath As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+                Dim fullDirectoryPath As String = IO.Path.Combine(appDataPath, "FentafenMIVOLOR2D\icons")
                 If IO.Directory.Exists(fullDirectoryPath) = False Then IO.Directory.CreateDirectory(fullDirectoryPath)
                 Return fullDirectoryPath
             Catch ex As Exception

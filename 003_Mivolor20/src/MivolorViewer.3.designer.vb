@@ -14,7 +14,7 @@ Partial Public Class MivolorViewer
     Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
     Friend WithEvents ExportImageStripButton As System.Windows.Forms.ToolStripButton
 
-    Private _c As New Coordinates()
+    Private _lastCoordinates As New Coordinates()
     Private _tableinfos As New List(Of String)
     Private _lastButton As String = ""
     Private _allowSplitterMovedEvent As Boolean = False
@@ -175,8 +175,8 @@ Partial Public Class MivolorViewer
 
         _activeviewframes.PerformAction(Sub(x) InitializeViewFrame(x))
 
-        _c.X = UserSettings.Settings.LastX
-        _c.Y = UserSettings.Settings.LastY
+        _lastCoordinates.X = UserSettings.Settings.LastX
+        _lastCoordinates.Y = UserSettings.Settings.LastY
 
         For i As Integer = 0 To _viewframes.Length - 1
             AddHandler _viewframes(i).MapMain.ZoomChanged, AddressOf OnZoomChanged

@@ -373,7 +373,7 @@ Partial Public Class MivolorViewer
                                    ByVal haloColorBlue As Integer, ByVal haloColorAlpha As Integer,
                                    ByVal haloWidth As Integer)
 
-        Dim brush As Color
+        Dim textColor As Color
         Dim font As Font
         Dim fontstyleenum As FontStyle
         Dim pen As Pen
@@ -387,13 +387,13 @@ Partial Public Class MivolorViewer
              fontstyleenum)
 
 
-        brush = Color.FromArgb(fontColorAlpha, fontColorRed, fontColorGreen, fontColorBlue)
+        textColor = Color.FromArgb(fontColorAlpha, fontColorRed, fontColorGreen, fontColorBlue)
         pen = New Pen(Color.FromArgb(haloColorAlpha, haloColorRed, haloColorGreen, haloColorBlue), haloWidth)
 
         ' Unlike the Add methods, this one has no Try block. An out-of-range color component, a
         ' bad font size or a failing Font constructor reaches the caller, and the previous text
         ' style is kept.
-        _textstyle = New TextStyle(font, brush, pen)
+        _textstyle = New TextStyle(font, textColor, pen)
     End Sub
 
     ''' <summary>
@@ -508,17 +508,17 @@ Partial Public Class MivolorViewer
     ByVal width As Integer, ByVal height As Integer, ByVal offsetX As Integer, ByVal offsetY As Integer, ByVal rotation As Integer, ByVal scale As Integer)
         Try
 
-            Dim codeShortEnum As SymbolIconType
-            Dim tempCodeShort = TryParseEnum(GetType(Mivolor.Controls.SymbolIconType), type)
+            Dim iconType As SymbolIconType
+            Dim parsedIconType = TryParseEnum(GetType(Mivolor.Controls.SymbolIconType), type)
             ' Assigning Nothing to an enum gives its zero value, so an unrecognized type name
             ' yields the SymbolIconType member valued 0.
-            codeShortEnum = Nothing
-            If (Not tempCodeShort Is Nothing) Then codeShortEnum = tempCodeShort
+            iconType = Nothing
+            If (Not parsedIconType Is Nothing) Then iconType = parsedIconType
 
             Dim symbol As SimpleSymbol
             ' The outline pen and the fill brush use the same color, alpha included.
             symbol = New SimpleSymbol(
-            codeShortEnum,
+            iconType,
             New Size(width, height),
             New List(Of Pen)({New Pen(Color.FromArgb(a, r, g, b))}),
             New List(Of Brush)({New SolidBrush(Color.FromArgb(a, r, g, b))}))
@@ -603,18 +603,18 @@ Partial Public Class MivolorViewer
             hatchStyleEnum = HatchStyle.Cross
             If (Not tempHatchStyle Is Nothing) Then hatchStyleEnum = tempHatchStyle
 
-            Dim tempBackcolor As Color
-            tempBackcolor = Color.Red
+            Dim hatchBackColor As Color
+            hatchBackColor = Color.Red
             'ha R=G=B=-1, akkor a háttérszín átlátszó
             If backRed = -1 AndAlso backGreen = -1 AndAlso backBlue = -1 Then
-                tempBackcolor = Color.Transparent
+                hatchBackColor = Color.Transparent
             Else
-                tempBackcolor = Color.FromArgb(backAlpha, backRed, backGreen, backBlue)
+                hatchBackColor = Color.FromArgb(backAlpha, backRed, backGreen, backBlue)
             End If
 
             ' Color.FromArgb throws for any component outside 0..255. The exception is logged and
             ' no brush is added.
-            brush = New HatchBrush(hatchStyleEnum, Color.FromArgb(foreAlpha, foreRed, foreGreen, foreBlue), tempBackcolor)
+            brush = New HatchBrush(hatchStyleEnum, Color.FromArgb(foreAlpha, foreRed, foreGreen, foreBlue), hatchBackColor)
             _brushes.Add(brush)
 
         Catch ex As Exception

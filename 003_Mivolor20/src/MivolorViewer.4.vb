@@ -447,12 +447,12 @@ Partial Public Class MivolorViewer
         ' The settings string is logged line by line, split on CRLF. A Nothing argument throws
         ' here, before anything is loaded.
         Logger.WriteEntries(settings.Split(New String() {vbCrLf}, StringSplitOptions.None), "Information")
-        Dim o As Options = New Options()
+        Dim newOptions As Options = New Options()
         ' The new Options starts as a copy of the current settings, and the string is read into it
         ' afterwards, so it does not start from defaults.
-        o.CopyValues(UserSettings.Settings)
-        o.OpenString(settings)
-        SetOptions(o)
+        newOptions.CopyValues(UserSettings.Settings)
+        newOptions.OpenString(settings)
+        SetOptions(newOptions)
     End Sub
 
     Public Sub AddTableInfo(ByVal tableinfo As String)
@@ -526,12 +526,12 @@ Partial Public Class MivolorViewer
                     frame.MapMain.OrthoZoom -= 1
                 Next
             Case "XYStripButton"
-                ' The dialog opens on the last accepted coordinate. _c changes only when the user
+                ' The dialog opens on the last accepted coordinate. _lastCoordinates changes only when the user
                 ' confirms with OK.
-                Dim cf As New CoordinateForm(New Coordinates(_c.Y, _c.X, _c.EPSG, _c.EPSGName, _c.EPSGParams))
+                Dim cf As New CoordinateForm(New Coordinates(_lastCoordinates.Y, _lastCoordinates.X, _lastCoordinates.EPSG, _lastCoordinates.EPSGName, _lastCoordinates.EPSGParams))
                 If cf.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     GoToCoord(cf.Coordinates.X, cf.Coordinates.Y, cf.Coordinates.EPSG, cf.Coordinates.EPSGName, cf.Coordinates.EPSGParams)
-                    _c.CopyValues(cf.Coordinates.Y, cf.Coordinates.X, cf.Coordinates.EPSG, cf.Coordinates.EPSGName, cf.Coordinates.EPSGParams)
+                    _lastCoordinates.CopyValues(cf.Coordinates.Y, cf.Coordinates.X, cf.Coordinates.EPSG, cf.Coordinates.EPSGName, cf.Coordinates.EPSGParams)
                 End If
             Case "LocationStripButton"
                 UpdateButton("LocationStripButton")

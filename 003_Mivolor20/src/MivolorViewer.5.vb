@@ -27,15 +27,15 @@ Partial Public Class MivolorViewer
 
             Dim fbase As String = dia.FileName, fname As String
             For i = 0 To _activeviewframes.Length - 1
-                Dim ftype As String = "_view" & _activeviewframes(i).ViewIndex & "_" & _activeviewframes(i).MapMain.Orientation.ToString
+                Dim viewSuffix As String = "_view" & _activeviewframes(i).ViewIndex & "_" & _activeviewframes(i).MapMain.Orientation.ToString
                 ' The suffix goes before the extension. Example: "map.jpg" from view 2 with
                 ' orientation EastOriented becomes "map_view2_EastOriented.jpg", and "map" becomes
                 ' the same. The check is case-sensitive, so "map.JPG" takes the else branch and
                 ' gets the suffix and ".jpg" appended after it.
                 If fbase.EndsWith(".jpg") Then
-                    fname = fbase.Replace(".jpg", ftype & ".jpg")
+                    fname = fbase.Replace(".jpg", viewSuffix & ".jpg")
                 Else
-                    fname = fbase & ftype & ".jpg"
+                    fname = fbase & viewSuffix & ".jpg"
                 End If
 
                 Dim b As Bitmap
@@ -52,8 +52,8 @@ Partial Public Class MivolorViewer
                     ' below comes from Extent. Example: a width of 500 over 1000 pixels gives 0.5,
                     ' so a north-up view writes 0.5 and -0.5 as the scale terms.
                     Dim pixelSize As Double = vr.Width / m.Width
-                    Dim D As Double = pixelSize
-                    Dim w As Double = -pixelSize
+                    Dim xScale As Double = pixelSize
+                    Dim yScale As Double = -pixelSize
                     Dim b1 As Double = 0, b2 As Double = 0
 
                     ' Half a pixel is added or subtracted, towards the inside of the extent, because a
@@ -66,22 +66,22 @@ Partial Public Class MivolorViewer
                     ' both scale terms. South and West zero the scale terms and put the pixel size
                     ' in the rotation terms, which swaps the image axes.
                     If _activeviewframes(i).MapMain.Orientation = OrientationType.EastOriented Then
-                        D = -pixelSize
-                        w = pixelSize
+                        xScale = -pixelSize
+                        yScale = pixelSize
                         b1 = 0
                         b2 = 0
                         x0 = mb.Right - pixelSize / 2
                         y0 = mb.Bottom + pixelSize / 2
                     ElseIf _activeviewframes(i).MapMain.Orientation = OrientationType.SouthOriented Then
-                        D = 0
-                        w = 0
+                        xScale = 0
+                        yScale = 0
                         b1 = -pixelSize
                         b2 = -pixelSize
                         x0 = mb.Right - pixelSize / 2
                         y0 = mb.Top - pixelSize / 2
                     ElseIf _activeviewframes(i).MapMain.Orientation = OrientationType.WestOriented Then
-                        D = 0
-                        w = 0
+                        xScale = 0
+                        yScale = 0
                         b1 = pixelSize
                         b2 = pixelSize
                         x0 = mb.Left + pixelSize / 2
@@ -90,17 +90,17 @@ Partial Public Class MivolorViewer
 
                     ' The world file sits next to the image with the same name and a .jgw
                     ' extension. FileMode.Create overwrites any existing file.
-                    Dim header As String = System.IO.Path.ChangeExtension(fname, "jgw")
-                    Dim fss As New System.IO.FileStream(header, System.IO.FileMode.Create)
+                    Dim worldFilePath As String = System.IO.Path.ChangeExtension(fname, "jgw")
+                    Dim fss As New System.IO.FileStream(worldFilePath, System.IO.FileMode.Create)
                     Dim sw As New System.IO.StreamWriter(fss)
                     ' The six lines follow the world file order: x pixel size, the two rotation
                     ' terms, y pixel size, then x and y of the centre of the upper-left pixel.
                     ' Values go through _numberFormat_EnUS rather than the current culture, so the
                     ' file does not depend on the user's locale.
-                    sw.WriteLine(D.ToString(_numberFormat_EnUS))
+                    sw.WriteLine(xScale.ToString(_numberFormat_EnUS))
                     sw.WriteLine(b1.ToString(_numberFormat_EnUS))
                     sw.WriteLine(b2.ToString(_numberFormat_EnUS))
-                    sw.WriteLine(w.ToString(_numberFormat_EnUS))
+                    sw.WriteLine(yScale.ToString(_numberFormat_EnUS))
                     sw.WriteLine(x0.ToString(_numberFormat_EnUS))
                     sw.WriteLine(y0.ToString(_numberFormat_EnUS))
                     sw.Flush()
@@ -251,10 +251,9 @@ Partial Public Class MivolorViewer
         ' The layout is picked by the item's Name. Renaming one of these designer items makes its
         ' click fall into Case Else and do nothing.
         Dim tsmi As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
-        Dim n As String = tsmi.Name
         Dim newLayout As Mivolor20.Layout
 
-        Select Case n
+        Select Case tsmi.Name
             Case "SingleToolStripMenuItem"
                 newLayout = Mivolor20.Layout.Mono
             Case "DualToolStripMenuItem"
@@ -480,8 +479,8 @@ Partial Public Class MivolorViewer
                                    Not UserSettings.Settings.ProxyAddress = opt.ProxyAddress OrElse
                                    Not UserSettings.Settings.ProxyUser = opt.ProxyUser OrElse
                                    Not UserSettings.Settings.ProxyPassword = opt.ProxyPassword
-        Dim chUpRx As Boolean = Not UserSettings.Settings.FastObliqueOverlay = opt.FastObliqueOverlay
-        Dim chUpRx_NumPoints As Boolean = Not UserSettings.Settings.FastObliqueOverlayNumPoints = opt.FastObliqueOverlayNumPoints
+        Dim chFastOverlay As Boolean = Not UserSettings.Settings.FastObliqueOverlay = opt.FastObliqueOverlay
+        Dim chFastOverlayNumPoints As Boolean = Not UserSettings.Settings.FastObliqueOverlayNumPoints = opt.FastObliqueOverlayNumPoints
         Dim chTileLayer As Boolean = Not UserSettings.Settings.TileOverlays = opt.TileOverlays
         Dim chBaseMapLayer As Boolean = Not UserSettings.Settings.BaseLayerPriority = opt.BaseLayerPriority
 

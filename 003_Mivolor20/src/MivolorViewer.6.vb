@@ -181,13 +181,13 @@ Partial Public Class MivolorViewer
     Private Sub DataModeChanged(ByRef activeviewframes As ViewFrame(), ByVal setting As Options)
 
         Dim msg As String = Nothing
-        Dim msgi As String
+        Dim frameMsg As String
         For Each frame As ViewFrame In _activeviewframes
-            msgi = Nothing
-            msgi = frame.OnDataModeChanged(UserSettings.Settings)
+            frameMsg = Nothing
+            frameMsg = frame.OnDataModeChanged(UserSettings.Settings)
             ' In VB, a String compared with = Nothing is also True for "", so an empty message
             ' counts as no message.
-            If msg = Nothing And Not msgi = Nothing Then msg = msgi
+            If msg = Nothing And Not frameMsg = Nothing Then msg = frameMsg
         Next
         If Not msg = Nothing Then
             MessageBox.Show(msg, Translator.LibraryNotLoadedTitle)
@@ -423,13 +423,13 @@ Partial Public Class MivolorViewer
 
         ' viewindex is taken as 1-based here, so a value of 0 would index out of range. The mode
         ' combines the new view with the frame's current orientation.
-        Dim mystr As String = UserSettings.ViewAndOrientationToMode(e.View, _viewframes(viewindex - 1).MapMain.Orientation)
+        Dim newMode As String = UserSettings.ViewAndOrientationToMode(e.View, _viewframes(viewindex - 1).MapMain.Orientation)
 
-        RaiseEvent ModeChanged(mystr, viewindex)
+        RaiseEvent ModeChanged(newMode, viewindex)
 
         ' This runs after both events are raised, so host handlers see ModeChanged before
         ' OnModeChanged acts.
-        OnModeChanged(viewindex, mystr)
+        OnModeChanged(viewindex, newMode)
     End Sub
 
     Private Sub OnOrientationChanged(ByVal sender As System.Object, ByVal e As OrientationEventArgs)
@@ -437,11 +437,11 @@ Partial Public Class MivolorViewer
         RaiseEvent OrientationChanged(e.Orientation.ToString, viewindex)
 
         ' Combines the frame's current view with the new orientation.
-        Dim mystr As String = UserSettings.ViewAndOrientationToMode(_viewframes(viewindex - 1).MapMain.View, e.Orientation)
+        Dim newMode As String = UserSettings.ViewAndOrientationToMode(_viewframes(viewindex - 1).MapMain.View, e.Orientation)
 
-        RaiseEvent ModeChanged(mystr, viewindex)
+        RaiseEvent ModeChanged(newMode, viewindex)
 
-        OnModeChanged(viewindex, mystr)
+        OnModeChanged(viewindex, newMode)
     End Sub
     Private Sub OnProjectionChanged(ByVal sender As Object, ByVal e As ProjectionEventArgs)
         RaiseEvent ProjectionChanged(e.Projection.Name, GetViewIndex(sender))

@@ -180,44 +180,44 @@ Partial Public Class MivolorViewer
     ''' Only the frame indexes each layout lists here are stored, for example frames 3, 4 and 5 in
     ''' Tri. Other indexes are ignored, but the mode settings are still saved every time.
     ''' </summary>
-    Private Sub OnModeChanged(ByVal i As Integer, ByVal mode As String)
+    Private Sub OnModeChanged(ByVal viewIndex As Integer, ByVal mode As String)
         Select Case UserSettings.Settings.LayoutType
             Case Mivolor20.Layout.Mono
-                If i = 3 Then UserSettings.Settings.MonoViewFrame3Mode = mode
+                If viewIndex = 3 Then UserSettings.Settings.MonoViewFrame3Mode = mode
             Case Mivolor20.Layout.Dual
-                If i = 1 Then
+                If viewIndex = 1 Then
                     UserSettings.Settings.DualViewFrame1Mode = mode
-                ElseIf i = 3 Then
+                ElseIf viewIndex = 3 Then
                     UserSettings.Settings.DualViewFrame3Mode = mode
                 End If
             Case Mivolor20.Layout.Tri
-                If i = 3 Then
+                If viewIndex = 3 Then
                     UserSettings.Settings.TriViewFrame3Mode = mode
-                ElseIf i = 4 Then
+                ElseIf viewIndex = 4 Then
                     UserSettings.Settings.TriViewFrame4Mode = mode
-                ElseIf i = 5 Then
+                ElseIf viewIndex = 5 Then
                     UserSettings.Settings.TriViewFrame5Mode = mode
                 End If
             Case Mivolor20.Layout.Tetra
-                If i = 1 Then
+                If viewIndex = 1 Then
                     UserSettings.Settings.TetraViewFrame1Mode = mode
-                ElseIf i = 2 Then
+                ElseIf viewIndex = 2 Then
                     UserSettings.Settings.TetraViewFrame2Mode = mode
-                ElseIf i = 4 Then
+                ElseIf viewIndex = 4 Then
                     UserSettings.Settings.TetraViewFrame4Mode = mode
-                ElseIf i = 5 Then
+                ElseIf viewIndex = 5 Then
                     UserSettings.Settings.TetraViewFrame5Mode = mode
                 End If
             Case Mivolor20.Layout.Penta
-                If i = 1 Then
+                If viewIndex = 1 Then
                     UserSettings.Settings.PentaViewFrame1Mode = mode
-                ElseIf i = 2 Then
+                ElseIf viewIndex = 2 Then
                     UserSettings.Settings.PentaViewFrame2Mode = mode
-                ElseIf i = 3 Then
+                ElseIf viewIndex = 3 Then
                     UserSettings.Settings.PentaViewFrame3Mode = mode
-                ElseIf i = 4 Then
+                ElseIf viewIndex = 4 Then
                     UserSettings.Settings.PentaViewFrame4Mode = mode
-                ElseIf i = 5 Then
+                ElseIf viewIndex = 5 Then
                     UserSettings.Settings.PentaViewFrame5Mode = mode
                 End If
         End Select
@@ -243,14 +243,6 @@ Partial Public Class MivolorViewer
 
 #Region "Private"
 #Region "Design"
-
-    'pens
-
-    'brushes
-
-    'symbols
-
-    'textstyle
 
 #End Region
 

@@ -110,21 +110,21 @@ Partial Class CoordinateForm
     Private Sub btnSelectProj_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnSelectProj.Click
         ' The projection picker needs a file named "epsg" in the configured Path folder. For
         ' example, C:\data and C:\data\ both give C:\data\epsg.
-        Dim folderp As String = MachineSettings.ReadSetting("Path")
+        Dim epsgPath As String = MachineSettings.ReadSetting("Path")
 
         Dim msg As String = Translator.OptionsForm4
 
-        If Not System.IO.Directory.Exists(folderp) Then
+        If Not System.IO.Directory.Exists(epsgPath) Then
             MessageBox.Show(msg)
         Else
-            If folderp.EndsWith("\") Then
-                folderp = folderp & "epsg"
+            If epsgPath.EndsWith("\") Then
+                epsgPath = epsgPath & "epsg"
             Else
-                folderp = folderp & "\epsg"
+                epsgPath = epsgPath & "\epsg"
             End If
 
-            If System.IO.File.Exists(folderp) = False Then
-                MessageBox.Show(msg + " (" + folderp + ")")
+            If System.IO.File.Exists(epsgPath) = False Then
+                MessageBox.Show(msg + " (" + epsgPath + ")")
             Else
                 Using f As New ProjectionForm(_coordinates.EPSG, _coordinates.EPSGName, _coordinates.EPSGParams)
 

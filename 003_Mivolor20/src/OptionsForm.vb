@@ -43,10 +43,9 @@ Friend Class OptionsForm
         cmbTable.Items.Clear()
         cmbTable.Items.Add("<None>")
         For i As Integer = 0 To _tableinfos.Count - 1
-            Dim s = _tableinfos(i)
             ' Each entry is "table,col1,col2,...". Only the first field goes into the table list
             ' here.
-            Dim items() As String = s.Split(","c)
+            Dim items() As String = _tableinfos(i).Split(","c)
             If items.Length >= 1 Then
                 cmbTable.Items.Add(items(0))
             End If
@@ -360,8 +359,7 @@ Friend Class OptionsForm
         rdoLocationOther.Checked = (_opt.LocationProj = LocationMeasurementProjection.Other)
 
         ' The cast relies on the combo items being in the same order as the Layout enum values.
-        Dim layoutIndex As Integer = CInt(_opt.LayoutType)
-        cmbLayout.SelectedIndex = layoutIndex
+        cmbLayout.SelectedIndex = CInt(_opt.LayoutType)
 
         ' Called directly because setting the same SelectedIndex again raises no event, and
         ' LayoutType must still be set from it.
@@ -511,8 +509,7 @@ Friend Class OptionsForm
         cmbFieldY.Items.Add("<None>")
         If selected > 0 Then
             ' Offset by one because of the "<None>" entry at combo index 0.
-            Dim str = _tableinfos.Item(selected - 1)
-            Dim items() As String = str.Split(","c)
+            Dim items() As String = _tableinfos.Item(selected - 1).Split(","c)
             If items.Length >= 1 Then
                 ' Starts at 1 to skip the table name: "Roads,Area,Len" gives the columns "Area"
                 ' and "Len".
@@ -826,8 +823,7 @@ Friend Class OptionsForm
                 sb.Append(item)
                 appendComma = True
             Next
-            Dim sel As String = sb.ToString()
-            _opt.TileOverlays = sel
+            _opt.TileOverlays = sb.ToString()
         End If
     End Sub
 

@@ -103,7 +103,7 @@ Friend Class ProjectionForm
 
     Private Sub RemoveFromMostUsed(item As String)
         Dim epsgArray() As String = _epsgMostUsed.Split(";"c)
-        Dim first As Boolean = False
+        Dim appendSeparator As Boolean = False
         Dim builder As New StringBuilder
         For i As Integer = 0 To epsgArray.Length - 1
             ' Every occurrence of the code is dropped; removing the last one leaves an empty
@@ -111,13 +111,12 @@ Friend Class ProjectionForm
             If epsgArray(i) <> item Then
                 ' A separator goes before every kept code except the first, so the result never
                 ' starts or ends with ";".
-                If first Then builder.Append(";")
+                If appendSeparator Then builder.Append(";")
                 builder.Append(epsgArray(i))
-                first = True
+                appendSeparator = True
             End If
         Next
-        Dim result As String = builder.ToString()
-        _epsgMostUsed = result
+        _epsgMostUsed = builder.ToString()
         SaveMostUsed()
     End Sub
 
@@ -127,19 +126,19 @@ Friend Class ProjectionForm
             SaveMostUsed()
             Return
         End If
-        Dim temp As String = _epsgMostUsed
-        Dim tempTemp As String = ";" + _epsgMostUsed + ";"
+        Dim newMostUsed As String = _epsgMostUsed
+        Dim wrappedMostUsed As String = ";" + _epsgMostUsed + ";"
 
         ' The ";" wrap prevents duplicates without partial matches: with "3785;4326", adding "326"
         ' still appends because ";326;" is not found.
-        If tempTemp.IndexOf(";" + item + ";") = -1 Then
-            If temp <> String.Empty Then
-                temp += ";" + item
+        If wrappedMostUsed.IndexOf(";" + item + ";") = -1 Then
+            If newMostUsed <> String.Empty Then
+                newMostUsed += ";" + item
             Else
-                temp = item
+                newMostUsed = item
             End If
         End If
-        _epsgMostUsed = temp
+        _epsgMostUsed = newMostUsed
         SaveMostUsed()
     End Sub
 
@@ -164,12 +163,12 @@ Friend Class ProjectionForm
         End If
 
         Dim item As String = lvwProjections.Items(selectedIndices.Item(0)).Text
-        Dim i As Integer
+        Dim epsgCode As Integer
         ' The projection the dialog was opened with can't be removed from the most-used list.
         removeFromMostUsedToolStripMenuItem.Enabled = (_currentepsg.ToString() <> item)
-        If Int32.TryParse(item, i) Then
+        If Int32.TryParse(item, epsgCode) Then
             ' The selection is stored as soon as it changes, not only when OK is pressed.
-            _epsg = i
+            _epsg = epsgCode
             _epsgName = lvwProjections.Items(selectedIndices.Item(0)).SubItems(1).Text
             _epsgParams = lvwProjections.Items(selectedIndices.Item(0)).SubItems(2).Text
         End If
@@ -315,9 +314,9 @@ Friend Class ProjectionForm
             Return
         End If
         Dim item As String = lvwProjections.Items(selectedIndices.Item(0)).Text
-        Dim i As Integer
-        If Int32.TryParse(item, i) Then
-            _epsg = i
+        Dim epsgCode As Integer
+        If Int32.TryParse(item, epsgCode) Then
+            _epsg = epsgCode
             _epsgName = lvwProjections.Items(selectedIndices.Item(0)).SubItems(1).Text
             _epsgParams = lvwProjections.Items(selectedIndices.Item(0)).SubItems(2).Text
             ' Confirming a projection also adds it to the most-used list.

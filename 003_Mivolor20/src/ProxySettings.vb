@@ -6,9 +6,9 @@ Friend Class ProxySettings
         Me.New()
         ' The designer texts are English, so only other languages need relabeling.
         If Translator.Language <> Language.en Then ChangeLanguage()
-        Dim p As New Uri("http://" & proxyServerAddressAndPort)
-        _proxyAddress = p.Host
-        _proxyPort = p.Port.ToString
+        Dim proxyUri As New Uri("http://" & proxyServerAddressAndPort)
+        _proxyAddress = proxyUri.Host
+        _proxyPort = proxyUri.Port.ToString
         txtAddress.Text = _proxyAddress
         txtPort.Text = _proxyPort
     End Sub

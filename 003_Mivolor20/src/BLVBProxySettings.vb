@@ -103,9 +103,9 @@ Public Class BLVBProxySettings
             Dim proxyServer As String = GetProxyServer()
             Dim form As ProxySettings = New ProxySettings(proxyServer)
 
-            Dim ds As DialogResult = form.ShowDialog()
+            Dim result As DialogResult = form.ShowDialog()
 
-            If ds = DialogResult.OK Then
+            If result = DialogResult.OK Then
                 Dim proxyUser As String = form.ProxyUser
                 Dim proxyPassword As String = form.ProxyPassword
 

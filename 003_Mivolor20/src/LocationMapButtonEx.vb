@@ -32,17 +32,17 @@ Public Class LocationMapButtonEx
     Private Function GetLocationString(ByVal measuredPoint As Point) As String
             Dim pj = New Projector2()
             Dim x As Double = measuredPoint.X
-            Dim a As Mivolor.Controls.XY
+            Dim lonLat As Mivolor.Controls.XY
             Dim y As Double = measuredPoint.Y
-            Dim s As String = ""
+            Dim errorMsg As String = ""
             ' Lon and Lat come from the point as measured. X and Y are x and y after Reproject,
             ' using the EPSG and parameters in UserSettings.
             pj.Reproject(3785, UserSettings.Settings.LinkEPSG, _
                          "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs" _
-                         , UserSettings.Settings.LinkEPSGParams, x, y, s)
-            a = ProjectionOsr.SphericalMercator.ToLatLon(measuredPoint.XY)
+                         , UserSettings.Settings.LinkEPSGParams, x, y, errorMsg)
+            lonLat = ProjectionOsr.SphericalMercator.ToLatLon(measuredPoint.XY)
             Return String.Format("Lon: {0}" & vbLf & "Lat: {1}" & vbLf & "X: {2}" & vbLf & "Y: {3}", _
-                                     a.X, a.Y, x, y)
+                                     lonLat.X, lonLat.Y, x, y)
     End Function
 
     'Legacy - do not use - All invalidating and drawing is performed in the base classes.

@@ -34,7 +34,7 @@ Public Class MivolorPrintDocument
 
 
             Dim fnt As Font
-            Dim alpha As Integer = 1
+            Dim lineNumber As Integer = 1
             Dim fntheigt As Integer = 16
             Dim arrayText As String()
             Dim img As Image
@@ -46,9 +46,7 @@ Public Class MivolorPrintDocument
             Dim yPos As Single = e.MarginBounds.Top
 
             ' Texts and FileNames are paired by index.
-            Dim text As String = Texts(_pagecounter)
-
-            arrayText = text.Split(New String() {vbCrLf}, StringSplitOptions.None)
+            arrayText = Texts(_pagecounter).Split(New String() {vbCrLf}, StringSplitOptions.None)
             img = Image.FromFile(FileNames(_pagecounter))
             e.Graphics.DrawImage(img, xPos, yPos)
 
@@ -56,10 +54,10 @@ Public Class MivolorPrintDocument
             img.Dispose()
 
             For i As Integer = 0 To arrayText.Length - 1
-                ' alpha starts at 1, so the first line sits 16 units below the image and the next
-                ' at 32.
-                e.Graphics.DrawString(arrayText(i), fnt, Brushes.Black, xPos, yPos + (alpha * fntheigt))
-                alpha = alpha + 1
+                ' lineNumber starts at 1, so the first line sits 16 units below the image and the
+                ' next at 32.
+                e.Graphics.DrawString(arrayText(i), fnt, Brushes.Black, xPos, yPos + (lineNumber * fntheigt))
+                lineNumber = lineNumber + 1
             Next
             fnt.Dispose()
         Catch ex As Exception

@@ -68,10 +68,8 @@ Friend Class Projector
                 Try
                     pjPtr1 = InitPlus(initialParams)
                     pjPtr2 = InitPlus(finalParams)
-                    Dim initialIsLL As Integer = IsProjLatLong(pjPtr1)
-                    Dim initialLL As Boolean = Convert.ToBoolean(initialIsLL)
-                    Dim finalIsLL As Integer = IsProjLatLong(pjPtr2)
-                    Dim finalLL As Boolean = Convert.ToBoolean(finalIsLL)
+                    Dim initialLL As Boolean = Convert.ToBoolean(IsProjLatLong(pjPtr1))
+                    Dim finalLL As Boolean = Convert.ToBoolean(IsProjLatLong(pjPtr2))
 
                     For i As Integer = 0 To x.Length - 1
                         Dim xx As Double = x(i)
@@ -131,8 +129,7 @@ Friend Class Projector
     Public Function IsLatLong(ByVal otherParams As String) As Boolean
         Try
             Dim pjPtr As Integer = InitPlus(otherParams)
-            Dim isLLptr As Integer = IsProjLatLong(pjPtr)
-            Dim isLL As Boolean = Convert.ToBoolean(isLLptr)
+            Dim isLL As Boolean = Convert.ToBoolean(IsProjLatLong(pjPtr))
             Free(pjPtr)
             Return isLL
         Catch ex As Exception

@@ -119,10 +119,10 @@ Friend Class Projector2
 
     Private Sub ReprojectOSGB36ToWGS84(ByRef x() As Double, ByRef y() As Double, ByRef err As String)
         For i As Integer = 0 To x.Length - 1
-            Dim osgbX, osgbY As Double
-            Helmert.FromOSGB36ToWGS84(x(i), y(i), osgbX, osgbY)
-            x(i) = osgbX
-            y(i) = osgbY
+            Dim lon, lat As Double
+            Helmert.FromOSGB36ToWGS84(x(i), y(i), lon, lat)
+            x(i) = lon
+            y(i) = lat
         Next
     End Sub
 

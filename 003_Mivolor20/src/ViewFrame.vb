@@ -187,23 +187,23 @@ Public Class ViewFrame
         Next
     End Sub
     Public Sub PrintPage(ByVal sender As Object, ByVal ev As System.Drawing.Printing.PrintPageEventArgs)
-        Dim linesPerPage As Integer = 1
-        Dim yPos As Integer = 16
+        Dim lineNumber As Integer = 1
+        Dim lineHeight As Integer = 16
 
         Try
 
             Dim printFont As New Font("Arial", 10)
-            Dim propertiesLayer As Layer = Me.MapMain.GetDefaultMeasurementsLayer
+            Dim measurementsLayer As Layer = Me.MapMain.GetDefaultMeasurementsLayer
             Dim wasEnabled As Boolean = False
-            If Not (propertiesLayer Is Nothing) Then
-                wasEnabled = propertiesLayer.Enabled
+            If Not (measurementsLayer Is Nothing) Then
+                wasEnabled = measurementsLayer.Enabled
                 ' The measurements layer is shown in the capture only when PrintDisplayResults is
                 ' set. Its previous state is restored straight after, so the screen view is
                 ' unchanged.
-                propertiesLayer.Enabled = UserSettings.Settings.PrintDisplayResults
+                measurementsLayer.Enabled = UserSettings.Settings.PrintDisplayResults
             End If
             Dim bm As Image = Me.GetImage
-            If Not (propertiesLayer Is Nothing) Then propertiesLayer.Enabled = wasEnabled
+            If Not (measurementsLayer Is Nothing) Then measurementsLayer.Enabled = wasEnabled
 
             Dim pd As System.Drawing.Printing.PrintDocument = CType(sender, System.Drawing.Printing.PrintDocument)
             Dim marginX As Single = pd.DefaultPageSettings.Margins.Left
@@ -216,8 +216,8 @@ Public Class ViewFrame
             Dim lines() As String = GetImageProperties.Split(New String() {vbCrLf}, StringSplitOptions.None)
 
             For i As Integer = 0 To lines.Length - 1
-                ev.Graphics.DrawString(lines(i), printFont, Brushes.Black, marginX, marginY + (linesPerPage * yPos))
-                linesPerPage += 1
+                ev.Graphics.DrawString(lines(i), printFont, Brushes.Black, marginX, marginY + (lineNumber * lineHeight))
+                lineNumber += 1
             Next
             bm.Dispose()
             printFont.Dispose()
@@ -244,10 +244,8 @@ Public Class ViewFrame
             RaiseEvent MercatorCenterChanged(Me.Mercatorcenterx, Me.Mercatorcentery, _viewIndex)
         End If
 
-        Dim localx As Double = Me.Mercatorcenterx
-        Dim localy As Double = Me.Mercatorcentery
-        Dim x() As Double = {e.UpperLeftXY.X, e.UpperRightXY.X, e.LowerLeftXY.X, e.LowerRightXY.X, localx}
-        Dim y() As Double = {e.UpperLeftXY.Y, e.UpperRightXY.Y, e.LowerLeftXY.Y, e.LowerRightXY.Y, localy}
+        Dim x() As Double = {e.UpperLeftXY.X, e.UpperRightXY.X, e.LowerLeftXY.X, e.LowerRightXY.X, Me.Mercatorcenterx}
+        Dim y() As Double = {e.UpperLeftXY.Y, e.UpperRightXY.Y, e.LowerLeftXY.Y, e.LowerRightXY.Y, Me.Mercatorcentery}
         Dim errorMsg As String = String.Empty
         Dim reproject As New Projector2
         ' The view reports its corners in spherical Mercator (EPSG:3785, a sphere with a = b =
@@ -328,10 +326,10 @@ Public Class ViewFrame
         Dim labelMessage As String
         Dim localx As Double = e.X
         Dim localy As Double = e.Y
-        ' msg3765 carries a leading separator for the status bar. msg3785 has none, because the
-        ' label puts it on its own line.
-        Dim msg3765 As String = String.Empty
-        Dim msg3785 As String = String.Empty
+        ' statusLinkText carries a leading separator for the status bar. labelLinkText has none,
+        ' because the label puts it on its own line.
+        Dim statusLinkText As String = String.Empty
+        Dim labelLinkText As String = String.Empty
         Dim errorMsg As String = String.Empty
         Dim reproject As New Projector2
 
@@ -341,21 +339,21 @@ Public Class ViewFrame
             reproject.Reproject(3785, UserSettings.Settings.LinkEPSG, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", UserSettings.Settings.LinkEPSGParams, localx, localy, errorMsg)
             Dim reprojInfo As ProjectionInfo = New ProjectionInfo(UserSettings.Settings.LinkEPSGParams)
             If reprojInfo.IsLatLon Then
-                msg3765 = String.Format(" | Lon = {0} º Lat = {1} º ({2})", localx.ToString("0.000000", _numberFormat_EnUS), localy.ToString("0.000000", _numberFormat_EnUS), "EPSG:" + UserSettings.Settings.LinkEPSG.ToString)
-                msg3785 = String.Format("Lon = {0} º Lat = {1} º ({2})", localx.ToString("0.000000", _numberFormat_EnUS), localy.ToString("0.000000", _numberFormat_EnUS), "EPSG:" + UserSettings.Settings.LinkEPSG.ToString)
+                statusLinkText = String.Format(" | Lon = {0} º Lat = {1} º ({2})", localx.ToString("0.000000", _numberFormat_EnUS), localy.ToString("0.000000", _numberFormat_EnUS), "EPSG:" + UserSettings.Settings.LinkEPSG.ToString)
+                labelLinkText = String.Format("Lon = {0} º Lat = {1} º ({2})", localx.ToString("0.000000", _numberFormat_EnUS), localy.ToString("0.000000", _numberFormat_EnUS), "EPSG:" + UserSettings.Settings.LinkEPSG.ToString)
             Else
                 ' Projected coordinates are converted to the display unit before formatting. For
                 ' example, 1000 m becomes 3280.84 ft. With the Other setting, the LocationMeasured
                 ' event therefore gets these converted values.
                 localx = ConvertLinear(localx)
                 localy = ConvertLinear(localy)
-                msg3765 = String.Format(" | X = {0} {2} Y = {1} {2} (EPSG:{3})", localx.ToString("0.00", _numberFormat_EnUS), localy.ToString("0.00", _numberFormat_EnUS), LinearUnits, UserSettings.Settings.LinkEPSG.ToString)
-                msg3785 = String.Format("X = {0} {2} Y = {1} {2} (EPSG:{3})", localx.ToString("0.00", _numberFormat_EnUS), localy.ToString("0.00", _numberFormat_EnUS), LinearUnits, UserSettings.Settings.LinkEPSG.ToString)
+                statusLinkText = String.Format(" | X = {0} {2} Y = {1} {2} (EPSG:{3})", localx.ToString("0.00", _numberFormat_EnUS), localy.ToString("0.00", _numberFormat_EnUS), LinearUnits, UserSettings.Settings.LinkEPSG.ToString)
+                labelLinkText = String.Format("X = {0} {2} Y = {1} {2} (EPSG:{3})", localx.ToString("0.00", _numberFormat_EnUS), localy.ToString("0.00", _numberFormat_EnUS), LinearUnits, UserSettings.Settings.LinkEPSG.ToString)
             End If
         End If
 
-        statusBarMessage = String.Format("X = {0} Y = {1} ({2}) {3}", e.X.ToString("0.00", _numberFormat_EnUS), e.Y.ToString("0.00", _numberFormat_EnUS), "Mercator", msg3765)
-        labelMessage = String.Format("<h5>X = {0} Y = {1} ({2}) <br/>{3}</h5>", e.X.ToString("0.00", _numberFormat_EnUS), e.Y.ToString("0.00", _numberFormat_EnUS), "Mercator", msg3785)
+        statusBarMessage = String.Format("X = {0} Y = {1} ({2}) {3}", e.X.ToString("0.00", _numberFormat_EnUS), e.Y.ToString("0.00", _numberFormat_EnUS), "Mercator", statusLinkText)
+        labelMessage = String.Format("<h5>X = {0} Y = {1} ({2}) <br/>{3}</h5>", e.X.ToString("0.00", _numberFormat_EnUS), e.Y.ToString("0.00", _numberFormat_EnUS), "Mercator", labelLinkText)
         toolStripStatusMeasure.Text = statusBarMessage
         ' Other sends the link-projection coordinates. Any other setting sends the raw Mercator
         ' ones.
@@ -377,27 +375,27 @@ Public Class ViewFrame
     Public Function GetImageProperties() As String
         Dim props As String
         Try
-            Dim image3785 As New StringBuilder
+            Dim propertiesText As New StringBuilder
             If UserSettings.Settings.PrintDisplayProperties And Me.MapMain.View = ViewType.Oblique Then
-                image3785.Append(Translator.ImageProperties3 & ObliqueWidth.ToString & "x" & ObliqueHeight.ToString & " (pixel)" & vbCrLf)
-                image3785.Append(vbCrLf)
-                image3785.Append(Translator.ImageProperties14 & vbCrLf)
-                image3785.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties4, Convert.ToString(Me.TotalULx, _numberFormat_EnUS), Convert.ToString(Me.TotalULy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
-                image3785.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties5, Convert.ToString(Me.TotalURx, _numberFormat_EnUS), Convert.ToString(Me.TotalURy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
-                image3785.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties6, Convert.ToString(Me.TotalLRx, _numberFormat_EnUS), Convert.ToString(Me.TotalLRy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
-                image3785.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties7, Convert.ToString(Me.TotalLLx, _numberFormat_EnUS), Convert.ToString(Me.TotalLLy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
+                propertiesText.Append(Translator.ImageProperties3 & ObliqueWidth.ToString & "x" & ObliqueHeight.ToString & " (pixel)" & vbCrLf)
+                propertiesText.Append(vbCrLf)
+                propertiesText.Append(Translator.ImageProperties14 & vbCrLf)
+                propertiesText.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties4, Convert.ToString(Me.TotalULx, _numberFormat_EnUS), Convert.ToString(Me.TotalULy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
+                propertiesText.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties5, Convert.ToString(Me.TotalURx, _numberFormat_EnUS), Convert.ToString(Me.TotalURy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
+                propertiesText.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties6, Convert.ToString(Me.TotalLRx, _numberFormat_EnUS), Convert.ToString(Me.TotalLRy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
+                propertiesText.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties7, Convert.ToString(Me.TotalLLx, _numberFormat_EnUS), Convert.ToString(Me.TotalLLy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
             End If
             If UserSettings.Settings.PrintDisplayVisibleExtent Then
-                image3785.Append(vbCrLf)
-                image3785.Append(Translator.ImageProperties15 & vbCrLf)
-                image3785.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties4, Convert.ToString(Me.VisibleULx, _numberFormat_EnUS), Convert.ToString(Me.VisibleULy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
-                image3785.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties5, Convert.ToString(Me.VisibleURx, _numberFormat_EnUS), Convert.ToString(Me.VisibleURy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
-                image3785.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties6, Convert.ToString(Me.VisibleLRx, _numberFormat_EnUS), Convert.ToString(Me.VisibleLRy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
-                image3785.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties7, Convert.ToString(Me.VisibleLLx, _numberFormat_EnUS), Convert.ToString(Me.VisibleLLy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
+                propertiesText.Append(vbCrLf)
+                propertiesText.Append(Translator.ImageProperties15 & vbCrLf)
+                propertiesText.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties4, Convert.ToString(Me.VisibleULx, _numberFormat_EnUS), Convert.ToString(Me.VisibleULy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
+                propertiesText.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties5, Convert.ToString(Me.VisibleURx, _numberFormat_EnUS), Convert.ToString(Me.VisibleURy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
+                propertiesText.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties6, Convert.ToString(Me.VisibleLRx, _numberFormat_EnUS), Convert.ToString(Me.VisibleLRy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
+                propertiesText.Append(String.Format("{0} : {1}, {2} [{3}]", Translator.ImageProperties7, Convert.ToString(Me.VisibleLLx, _numberFormat_EnUS), Convert.ToString(Me.VisibleLLy, _numberFormat_EnUS), UserSettings.Settings.LinkEPSGName) & vbCrLf)
             End If
 
             If UserSettings.Settings.PrintDisplayProperties Then
-                image3785.Append(vbCrLf)
+                propertiesText.Append(vbCrLf)
 
                 ' The translation key is built from the first letter of the orientation name. For
                 ' example, Normal gives "ImagePropertiesN". A new orientation value needs a
@@ -409,7 +407,7 @@ Public Class ViewFrame
                 If Me.MapMain.View = ViewType.Map AndAlso Me.MapMain.Orientation <> OrientationType.Bright_Normal Then
                     orientation = orientation & " - " & Translator.GetTranslation("ImagePropertiesO", Translator.ImagePropertiesO)
                 End If
-                image3785.Append(Translator.ImageProperties9 & orientation & vbCrLf)
+                propertiesText.Append(Translator.ImageProperties9 & orientation & vbCrLf)
             End If
 
 
@@ -420,10 +418,10 @@ Public Class ViewFrame
             If UserSettings.Settings.PrintDisplayDate And Me.MapMain.View = ViewType.Oblique AndAlso ObliqueID.Length > 6 Then
                 Dim dateString As String = ObliqueID.Substring(ObliqueID.Length - 6)
                 Dim shotDate As Date = New Date(CInt(dateString.Substring(0, 2)) + 2000, CInt(dateString.Substring(2, 2)), CInt(dateString.Substring(4)))
-                image3785.Append(Translator.ImageProperties10 & shotDate.ToString)
+                propertiesText.Append(Translator.ImageProperties10 & shotDate.ToString)
             End If
 
-            props = image3785.ToString
+            props = propertiesText.ToString
         Catch er As Exception
             Logger.WriteEntry(String.Format("{0} : {1} {2}", "ViewFrame.vb", "GetImageProperties", er.ToString), "Error")
             props = String.Empty

@@ -1,3 +1,5 @@
+Option Strict Off
+Option Explicit On
 Imports Mivolor.Controls
 Imports Mivolor.Controls.Geometries
 

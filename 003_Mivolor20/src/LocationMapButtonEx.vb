@@ -38,7 +38,7 @@ Public Class LocationMapButtonEx
             ' Lon and Lat come from the point as measured. X and Y are x and y after Reproject,
             ' using the EPSG and parameters in UserSettings.
             pj.Reproject(3785, UserSettings.Settings.LinkEPSG, _
-                         "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs" _
+                         Projector2.MERCATOR_PARAMS _
                          , UserSettings.Settings.LinkEPSGParams, x, y, errorMsg)
             lonLat = ProjectionOsr.SphericalMercator.ToLatLon(measuredPoint.XY)
             Return String.Format("Lon: {0}" & vbLf & "Lat: {1}" & vbLf & "X: {2}" & vbLf & "Y: {3}", _

@@ -39,7 +39,7 @@ Partial Public Class MivolorViewer
             Dim points As New List(Of Geometries.Point)
             Dim iStart, iEnd As Integer
             'nézet iterálása
-            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, pszError)
+            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, Projector2.MERCATOR_PARAMS, x, y, pszError)
             If pszError <> String.Empty Then Throw New ApplicationException(pszError)
 
 
@@ -112,7 +112,7 @@ Partial Public Class MivolorViewer
             Dim points As New List(Of Geometries.Point)
             Dim iStart, iEnd As Integer
 
-            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, pszError)
+            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, Projector2.MERCATOR_PARAMS, x, y, pszError)
             If pszError <> String.Empty Then Throw New ApplicationException(pszError)
 
 
@@ -173,7 +173,7 @@ Partial Public Class MivolorViewer
             Dim points As New List(Of Geometries.Point)
             Dim iStart, iEnd As Integer
 
-            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, pszError)
+            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, Projector2.MERCATOR_PARAMS, x, y, pszError)
             If pszError <> String.Empty Then Throw New ApplicationException(pszError)
 
 
@@ -277,7 +277,7 @@ Partial Public Class MivolorViewer
             ' The GeographicText is built once, and the same instance is added to every matching
             ' layer. x and y are reprojected from LinkEPSG like the other add methods' coordinates.
             Dim pszError As String = String.Empty
-            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, pszError)
+            _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, Projector2.MERCATOR_PARAMS, x, y, pszError)
             If pszError <> String.Empty Then Throw New ApplicationException(pszError)
             geographicText = New Geometries.GeographicText(New Geometries.Point(x, y), text)
 

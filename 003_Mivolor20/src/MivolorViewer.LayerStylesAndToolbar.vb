@@ -426,7 +426,7 @@ Partial Public Class MivolorViewer
         Dim sProjectionError As String = String.Empty
         Dim projector As New Projector2
         'To EPSG:3785 because we store Measurements this way
-        projector.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, sProjectionError)
+        projector.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, Projector2.MERCATOR_PARAMS, x, y, sProjectionError)
         ' A projection failure counts as near, so the caller treats the point as already handled.
         If sProjectionError <> String.Empty Then
             Return True

@@ -217,7 +217,7 @@ Partial Public Class MivolorViewer
             Dim y_orig As Double = y
             Logger.WriteEntries(New String() {"GoToCoord", String.Format("X: {0}; Y: {1} [{2} {3} {4}]", x.ToString(_numberFormat_EnUS), y.ToString(_numberFormat_EnUS), epsg.ToString(), epsgname, epsgparams)}, "Information")
             Dim errorText As String = String.Empty
-            _proj.Reproject(epsg, 3785, epsgparams, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", x, y, errorText)
+            _proj.Reproject(epsg, 3785, epsgparams, Projector2.MERCATOR_PARAMS, x, y, errorText)
             ' A failed reprojection is logged, and nothing is panned or saved.
             If errorText <> String.Empty Then
                 Logger.WriteEntry(String.Format("Error when reprojecting {0} {1} from {2} to {3}: {4}", x_orig, y_orig, epsgname, "Spherical Mercator", errorText), "Error")
@@ -233,7 +233,7 @@ Partial Public Class MivolorViewer
             UserSettings.Settings.SaveLastCoord()
 
             errorText = String.Empty
-            _proj.Reproject(3785, UserSettings.Settings.LinkEPSG, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", UserSettings.Settings.LinkEPSGParams, x, y, errorText)
+            _proj.Reproject(3785, UserSettings.Settings.LinkEPSG, Projector2.MERCATOR_PARAMS, UserSettings.Settings.LinkEPSGParams, x, y, errorText)
             If errorText <> String.Empty Then
                 Logger.WriteEntry(String.Format("Error when reprojecting {0} {1} from {2} to {3}: {4}", x_orig, y_orig, "Spherical Mercator", UserSettings.Settings.LinkEPSGName, errorText), "Error")
             End If

@@ -524,7 +524,7 @@ Partial Public Class MivolorViewer
             ' The target is EPSG 3785, given with a proj string for spherical Mercator on a sphere
             ' of radius 6378137 m. The points below are built from x and y after this call.
             _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, _
-                       "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs",
+                       Projector2.MERCATOR_PARAMS,
                         x, y, errorText)
             If errorText <> String.Empty Then Throw New ApplicationException(errorText)
 
@@ -568,7 +568,7 @@ Partial Public Class MivolorViewer
 
             Dim errorText As String = String.Empty
             _proj.Reproject(UserSettings.Settings.LinkEPSG, 3785, UserSettings.Settings.LinkEPSGParams, _
-                       "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs",
+                       Projector2.MERCATOR_PARAMS,
                         x, y, errorText)
             If errorText <> String.Empty Then Throw New ApplicationException(errorText)
 

@@ -251,7 +251,7 @@ Public Class ViewFrame
         ' The view reports its corners in spherical Mercator (EPSG:3785, a sphere with a = b =
         ' 6378137 m). They are reprojected in place into the user's link projection, and the
         ' center travels as the fifth element.
-        reproject.Reproject(3785, UserSettings.Settings.LinkEPSG, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", UserSettings.Settings.LinkEPSGParams, x, y, errorMsg)
+        reproject.Reproject(3785, UserSettings.Settings.LinkEPSG, Projector2.MERCATOR_PARAMS, UserSettings.Settings.LinkEPSGParams, x, y, errorMsg)
 
         Me.VisibleULx = x(0)
         Me.VisibleULy = y(0)
@@ -289,7 +289,7 @@ Public Class ViewFrame
         Dim y() As Double = {e.DiscreteImageInfo.Bounds.Top, e.DiscreteImageInfo.Bounds.Top, e.DiscreteImageInfo.Bounds.Bottom, e.DiscreteImageInfo.Bounds.Bottom}
         Dim errorMsg As String = String.Empty
         Dim reproject As New Projector2
-        reproject.Reproject(3785, UserSettings.Settings.LinkEPSG, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", UserSettings.Settings.LinkEPSGParams, x, y, errorMsg)
+        reproject.Reproject(3785, UserSettings.Settings.LinkEPSG, Projector2.MERCATOR_PARAMS, UserSettings.Settings.LinkEPSGParams, x, y, errorMsg)
 
         Me.TotalULx = x(0)
         Me.TotalULy = y(0)
@@ -336,7 +336,7 @@ Public Class ViewFrame
         ' When the link projection is Mercator itself, both secondary messages stay empty and
         ' localx/localy keep the Mercator values.
         If UserSettings.Settings.LinkEPSG <> 3785 Then
-            reproject.Reproject(3785, UserSettings.Settings.LinkEPSG, "+proj=merc +a=6378137 +b=6378137 +lat_ts=0.0 +lon_0=0.0 +x_0=0.0 +y_0=0 +k=1.0 +units=m +nadgrids=@null +no_defs", UserSettings.Settings.LinkEPSGParams, localx, localy, errorMsg)
+            reproject.Reproject(3785, UserSettings.Settings.LinkEPSG, Projector2.MERCATOR_PARAMS, UserSettings.Settings.LinkEPSGParams, localx, localy, errorMsg)
             Dim reprojInfo As ProjectionInfo = New ProjectionInfo(UserSettings.Settings.LinkEPSGParams)
             If reprojInfo.IsLatLon Then
                 statusLinkText = String.Format(" | Lon = {0} º Lat = {1} º ({2})", localx.ToString("0.000000", _numberFormat_EnUS), localy.ToString("0.000000", _numberFormat_EnUS), "EPSG:" + UserSettings.Settings.LinkEPSG.ToString)
